@@ -1,0 +1,93 @@
+' Stand-in for System.Data.OleDb with the Jet provider (Mono's throws NotImplementedException):
+' hands on to SQLite through Mono.Data.Sqlite. The .mdb/.vdf files are SQLite files. Compiled
+' into the assembly that uses it, so that its types win over System.Data's.
+Imports System.Data
+Imports System.Text.RegularExpressions
+Imports Mono.Data.Sqlite
+
+Namespace Global.System.Data.OleDb
+    Public Class OleDbConnection
+        Implements IDisposable
+        Friend ReadOnly Inner As New SqliteConnection()
+
+        Public Sub New(Optional ByVal connectionString As String = "")
+            Me.ConnectionString = connectionString
+        End Sub
+
+        ' The Data Source path of a Jet connection string, quotes stripped and "\" turned to "/".
+        Public Property ConnectionString As String
+
+        Public ReadOnly Property State As ConnectionState
+            Get
+                Return Inner.State
+            End Get
+        End Property
+
+        ' As with Jet, a missing database file is an error.
+        Public Sub Open()
+            Dim m As Match = Regex.Match(ConnectionString, "Data Source\s*=\s*([^;]*)", RegexOptions.IgnoreCase)
+            Dim path As String = m.Groups(1).Value.Trim().Trim("'"c, """"c).Replace("\", "/")
+            If Not IO.File.Exists(path) Then Throw New IO.FileNotFoundException("Could not find file '" & path & "'.", path)
+            Inner.ConnectionString = "Data Source=" & path
+            Inner.Open()
+        End Sub
+
+        Public Sub Close()
+            Inner.Close()
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            Inner.Dispose()
+        End Sub
+    End Class
+
+    ' Positional "?" parameters: the names are not bound, only the order.
+    Public Class OleDbParameterCollection
+        Friend ReadOnly Inner As SqliteCommand
+
+        Friend Sub New(ByVal command As SqliteCommand)
+            Inner = command
+        End Sub
+
+        Public Function AddWithValue(ByVal parameterName As String, ByVal value As Object) As SqliteParameter
+            Dim p As New SqliteParameter() With {.Value = value}
+            Inner.Parameters.Add(p)
+            Return p
+        End Function
+    End Class
+
+    Public Class OleDbCommand
+        Friend ReadOnly Inner As New SqliteCommand()
+        Private conn As OleDbConnection
+
+        Public Sub New(Optional ByVal cmdText As String = Nothing, Optional ByVal connection As OleDbConnection = Nothing)
+            Inner.CommandText = cmdText
+            Me.Connection = connection
+            Parameters = New OleDbParameterCollection(Inner)
+        End Sub
+
+        Public ReadOnly Property Parameters As OleDbParameterCollection
+
+        Public Property Connection As OleDbConnection
+            Get
+                Return conn
+            End Get
+            Set(ByVal value As OleDbConnection)
+                conn = value
+                Inner.Connection = If(value Is Nothing, Nothing, value.Inner)
+            End Set
+        End Property
+    End Class
+
+    Public Class OleDbDataAdapter
+        Public ReadOnly Property SelectCommand As OleDbCommand
+
+        Public Sub New(ByVal selectCommandText As String, ByVal selectConnection As OleDbConnection)
+            SelectCommand = New OleDbCommand(selectCommandText, selectConnection)
+        End Sub
+
+        Public Function Fill(ByVal dataSet As DataSet, ByVal srcTable As String) As Integer
+            Return New SqliteDataAdapter(SelectCommand.Inner).Fill(dataSet, srcTable)
+        End Function
+    End Class
+End Namespace
