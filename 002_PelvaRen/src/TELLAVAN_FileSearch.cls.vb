@@ -95,7 +95,7 @@ Public Class TELLAVAN_FileSearch
             ' by plain equality, so "OV?" and "MP?" match only those literal strings, not as
             ' wildcards.
             arrTypes = Split(strValue, "|", -1, CompareMethod.Text)
-            For X = 1 To UBound(arrTypes)
+            For X = 0 To UBound(arrTypes)
                 AddToColFileType(arrTypes(X))
             Next X
             ' This assigns the list back to itself through the property, so the field keeps the

@@ -214,7 +214,7 @@ Friend Class TELLAVAN_frmScanOne
 			xExt = GetMySetting("Global", "FileSelected", "386|BAT|BIN|BTM|CLA|COM|CSC|DLL|DRV|EXE|EX_|OCX|OV?|PIF|SYS|VXD|CSH|DOC|DOT|HLP|HTA|HTM|HTML|HTT|INF|INI|JS|JSE|JTD|MDB|MP?|MSO|ODB|OBT|PL|PM|POT|PPS|PPT|RTF|SH|SHB|SHS|SMM|VBE|VBS|VSD|VSS|VST|WSF|WSH|XLA|XLS")
 			Dim AryExt() As String = Split(xExt, "|", -1, CompareMethod.Text)
 			
-               For I = 1 To UBound(AryExt)
+               For I = 0 To UBound(AryExt)
                    AddToColFileType(AryExt(I))
                Next
 		End If

@@ -373,7 +373,7 @@ Partial Public Class frm_scan
 
             vSplit = Split(s, "|", , CompareMethod.Text)
 
-            For FN = 1 To UBound(vSplit)
+            For FN = 0 To UBound(vSplit)
                 AddToColFileType(vSplit(FN))
             Next FN
         End If
