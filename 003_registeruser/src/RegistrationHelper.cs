@@ -59,7 +59,8 @@ namespace registeruser
                System.Net.NetworkInformation.Ping p = new System.Net.NetworkInformation.Ping();
 
                System.Net.NetworkInformation.PingReply reply;
-               reply = p.Send("google.com");
+               // The host is a setting, SECURITY_PING_HOST, so a run can point it at this machine.
+               reply = p.Send(Environment.GetEnvironmentVariable("SECURITY_PING_HOST") ?? "google.com");
                // IcmpError still counts as online, because some host answered the request.
                if (reply.Status != System.Net.NetworkInformation.IPStatus.Success && reply.Status != System.Net.NetworkInformation.IPStatus.IcmpError)
                {
@@ -67,7 +68,8 @@ namespace registeruser
                }
                return true;
            }
-           catch (System.Net.NetworkInformation.PingException)
+           // Mono reports a host that does not resolve as a SocketException, where .NET wraps it in a PingException.
+           catch (Exception e) when (e is System.Net.NetworkInformation.PingException || e is System.Net.Sockets.SocketException)
            {
                return false;
            }
