@@ -39,7 +39,7 @@ Public Class SearchTests
     Public Sub Dispose() Implements IDisposable.Dispose
         SaveSetting("PelvaRen", "Global", "FileType", "All")
         AntiVirDb("delete from ex_extension")
-        AntiVirDb("delete from exclude_file_folder")
+        AntiVirDb("delete from exclude_file_folder where path = ?", Path.Combine(sDir, "skip"))
     End Sub
 
     <Fact>

@@ -23,7 +23,7 @@ namespace ValneNo
                 if (B is System.Windows.Forms.Button)
                 {
                     B.Cursor = Cursors.Hand;
-                    B.BackgroundImage = new Bitmap(Application.StartupPath + @"\image\2.png");
+                    B.BackgroundImage = new Bitmap(Application.StartupPath + @"/image/2.png");
                     B.BackgroundImageLayout = ImageLayout.Stretch;
                     // Buttons can grow, but they never shrink below 98 x 31, whatever size the
                     // designer set.
@@ -66,23 +66,23 @@ namespace ValneNo
                         // but keeps its existing image.
                         if (B.Name == "pb1")
                         {
-                            B.BackgroundImage = new Bitmap(Application.StartupPath + @"\image\u6.png");
+                            B.BackgroundImage = new Bitmap(Application.StartupPath + @"/image/u6.png");
                         }
                         if (B.Name == "pb2")
                         {
-                            B.BackgroundImage = new Bitmap(Application.StartupPath + @"\image\u7.png");
+                            B.BackgroundImage = new Bitmap(Application.StartupPath + @"/image/u7.png");
                         }
                         if (B.Name == "pb3")
                         {
-                            B.BackgroundImage = new Bitmap(Application.StartupPath + @"\image\u8.png");
+                            B.BackgroundImage = new Bitmap(Application.StartupPath + @"/image/u8.png");
                         }
                         if (B.Name == "pb4")
                         {
-                            B.BackgroundImage = new Bitmap(Application.StartupPath + @"\image\u9.png");
+                            B.BackgroundImage = new Bitmap(Application.StartupPath + @"/image/u9.png");
                         }
                         if (B.Name == "pb5")
                         {
-                            B.BackgroundImage = new Bitmap(Application.StartupPath + @"\image\u10.png");
+                            B.BackgroundImage = new Bitmap(Application.StartupPath + @"/image/u10.png");
                         }
 
                     }
@@ -138,14 +138,14 @@ namespace ValneNo
                 {
                     B.Cursor = Cursors.Hand;
                     B.Location = new System.Drawing.Point(447, 17);
-                    B.BackgroundImage = new Bitmap(Application.StartupPath + @"\image\back3.png");
+                    B.BackgroundImage = new Bitmap(Application.StartupPath + @"/image/back3.png");
                     B.Size = new System.Drawing.Size(20, 20);
                     B.BackColor = System.Drawing.Color.Transparent;
                 }
                 if (B.Name == "help1")
                 {
                     B.Location = new System.Drawing.Point(530, 390);
-                    B.BackgroundImage = new Bitmap(Application.StartupPath + @"\image\help.jpg");
+                    B.BackgroundImage = new Bitmap(Application.StartupPath + @"/image/help.jpg");
                     B.BackgroundImageLayout = ImageLayout.Stretch;
                     B.Cursor = Cursors.Hand;
 
@@ -163,7 +163,7 @@ namespace ValneNo
                 if (B.Name == "minimisebtn")
                 {
                     B.Cursor = Cursors.Hand;
-                    B.Location = new System.Drawing.Point(800, 0);
+                    B.Location = new System.Drawing.Point(775, 0);
                     B.Size = new System.Drawing.Size(25, 25);
                     B.BackColor = System.Drawing.Color.Transparent;
 
@@ -229,7 +229,7 @@ namespace ValneNo
                 tab.MaximumSize = new System.Drawing.Size(838, 582);
                 tab.MinimumSize = new System.Drawing.Size(838, 582);
                 
-                Icon ICOTrend = new System.Drawing.Icon(Application.StartupPath + "\\image\\logo.ico");
+                Icon ICOTrend = new System.Drawing.Icon(Application.StartupPath + "/image/logo.ico");
                 tab.Icon = ICOTrend;
 
             }
@@ -240,14 +240,14 @@ namespace ValneNo
                 tab.Location = new System.Drawing.Point(0, 0);
                 tab.MaximumSize = new System.Drawing.Size(592, 428);
                 tab.MinimumSize = new System.Drawing.Size(592, 428);
-                tab.BackgroundImage = new Bitmap(Application.StartupPath + @"\image\2u.png");
+                tab.BackgroundImage = new Bitmap(Application.StartupPath + @"/image/2u.png");
                 tab.BackgroundImageLayout = ImageLayout.Stretch;
             }
         }
         static public void seticon(Form f)
         {
             // The icon is loaded from disk on each call. If logo.ico is missing, this throws.
-            Icon ICOTrend = new System.Drawing.Icon(Application.StartupPath  + "\\image\\logo.ico");
+            Icon ICOTrend = new System.Drawing.Icon(Application.StartupPath  + "/image/logo.ico");
             f.Icon = ICOTrend;
         }
 

@@ -1,4 +1,5 @@
 using System.Management;
+using iTuner;
 
 namespace ValneNo
 {

@@ -233,7 +233,7 @@ namespace ValneNo
             // Equal minimum and maximum sizes fix the window at 592 by 428.
             this.MaximumSize = new System.Drawing.Size(592, 428);
             this.MinimumSize = new System.Drawing.Size(592, 428);
-            this.BackgroundImage = new Bitmap(Application.StartupPath + "\\image\\2u.png");
+            this.BackgroundImage = new Bitmap(Application.StartupPath + "/image/2u.png");
             this.BackgroundImageLayout = ImageLayout.Stretch;
             Class2.seticon(this);
         }
@@ -273,7 +273,7 @@ namespace ValneNo
 
         private void help1_Click(object sender, EventArgs e)
         {
-            System.Diagnostics.Process.Start(Application.StartupPath + "\\pelvatec antivirus help\\Pelvatec Antivirus Help.chm");
+            System.Diagnostics.Process.Start(Application.StartupPath + "/pelvatec antivirus help/Pelvatec Antivirus Help.chm");
         }
         public static USB_drive staticVar = null;
     }

@@ -142,7 +142,7 @@ namespace ValneNo
             // Equal minimum and maximum sizes fix the window size.
             this.MaximumSize = new Size(592, 428);
             this.MinimumSize = new Size(592, 428);
-            this.BackgroundImage = new Bitmap(Application.StartupPath + @"\image\2u.png");
+            this.BackgroundImage = new Bitmap(Application.StartupPath + @"/image/2u.png");
             this.BackgroundImageLayout = ImageLayout.Stretch;
             Class2.seticon(this);
             // Registry state is applied first and the saved database value then overrides it when
@@ -306,7 +306,7 @@ namespace ValneNo
 
         private void help1_Click(object sender, EventArgs e)
         {
-            System.Diagnostics.Process.Start(Application.StartupPath + @"\ragit antivirus help\Pelvatec Antivirus Help.chm");
+            System.Diagnostics.Process.Start(Application.StartupPath + @"/pelvatec antivirus help/Pelvatec Antivirus Help.chm");
 
         }
 

@@ -1,0 +1,20 @@
+using System;
+using System.Windows.Forms;
+
+namespace ValneNo
+{
+    static class Program
+    {
+        /// <summary>
+        /// Creates the windows the others return to, and runs the main window.
+        /// </summary>
+        [STAThread]
+        static void Main()
+        {
+            ValneNo.Main.staticVar = new Main();
+            Tools.staticVar = new Tools();
+            full_system_scan.staticVar = new full_system_scan();
+            Application.Run(ValneNo.Main.staticVar);
+        }
+    }
+}
