@@ -22,7 +22,7 @@ public class WindowsTests
         Ui.Click(Main.staticVar, "button2");
         Assert.True(Tools.staticVar.Visible);
         Ui.Click(Tools.staticVar, "button1");
-        var usb = Assert.Single(Application.OpenForms.OfType<usb_dr>());
+        var usb = Application.OpenForms.OfType<usb_dr>().Last();
         Assert.False(Tools.staticVar.Visible);
         Ui.Click(usb, "button1");
         Assert.True(Tools.staticVar.Visible);

@@ -1,0 +1,96 @@
+using System;
+using System.IO;
+using System.Linq;
+using System.Windows.Forms;
+using Microsoft.Win32;
+using Mono.Data.Sqlite;
+using ValneNo;
+using Xunit;
+
+public class UsbProtectionTests : IDisposable
+{
+    private const string Full = "Full Access ( Read && Write)", ReadOnly = "Read Only", Disabled = "Disabled";
+
+    public UsbProtectionTests() => Reset();
+
+    public void Dispose() => Reset();
+
+    private static RegistryKey UsbStor() => Registry.LocalMachine.CreateSubKey(@"SYSTEM\CurrentControlSet\Services\USBSTOR");
+
+    private static RegistryKey Policies() => Registry.LocalMachine.CreateSubKey(@"SYSTEM\CurrentControlSet\Control\StorageDevicePolicies");
+
+    private static void Reset()
+    {
+        UsbStor().SetValue("Start", 3, RegistryValueKind.DWord);
+        Policies().DeleteValue("WriteProtect", false);
+        Rows("delete from usb_drive");
+    }
+
+    /// <summary>Runs SQL on the anti_vir.mdb the program reads, and gives the usb_drive rows.</summary>
+    private static string[] Rows(string sql = "select check_status from usb_drive")
+    {
+        using (var con = new SqliteConnection("Data Source=" + Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "anti_vir.mdb")))
+        {
+            con.Open();
+            using (var reader = new SqliteCommand(sql, con).ExecuteReader())
+                return Enumerable.Range(0, 100).TakeWhile(_ => reader.Read()).Select(_ => reader.GetString(0)).ToArray();
+        }
+    }
+
+    private static usb_dr Open()
+    {
+        var form = new usb_dr();
+        form.Show();
+        return form;
+    }
+
+    private static string Choice(usb_dr form) => Enumerable.Range(1, 3).Select(i => Ui.Find<RadioButton>(form, "radioButton" + i)).Single(r => r.Checked).Text;
+
+    private static void Apply(usb_dr form, string choice, string answer)
+    {
+        Enumerable.Range(1, 3).Select(i => Ui.Find<RadioButton>(form, "radioButton" + i)).Single(r => r.Text == choice).Checked = true;
+        using (var boxes = new MessageBoxes(answer, "OK"))
+        {
+            Ui.Click(form, "button2");
+            Assert.StartsWith("In order to enable new setting", boxes.Texts.Last());
+        }
+    }
+
+    [Fact]
+    public void Opening_ShowsTheRegistryPolicy_UnlessAChoiceIsSaved()
+    {
+        Assert.Equal(Full, Choice(Open()));
+        Policies().SetValue("WriteProtect", 1, RegistryValueKind.DWord);
+        Assert.Equal(ReadOnly, Choice(Open()));
+        UsbStor().SetValue("Start", 4, RegistryValueKind.DWord);
+        Assert.Equal(Disabled, Choice(Open()));
+        Rows("insert into usb_drive(check_status) values ('Read Only')");
+        Assert.Equal(ReadOnly, Choice(Open()));
+    }
+
+    [Fact]
+    public void ApplyYes_KeepsOneRowAndSetsTheRegistry()
+    {
+        var form = Open();
+        Apply(form, ReadOnly, "Yes");
+        Assert.Equal(new[] { ReadOnly }, Rows());
+        Assert.Equal(new object[] { 3, 1 }, new[] { UsbStor().GetValue("Start"), Policies().GetValue("WriteProtect") });
+
+        Apply(form, Disabled, "Yes");
+        Assert.Equal(new[] { Disabled }, Rows());
+        Assert.Equal(4, UsbStor().GetValue("Start"));
+
+        Apply(form, Full, "Yes");
+        Assert.Equal(new[] { Full }, Rows());
+        Assert.Equal(new object[] { 3, 0 }, new[] { UsbStor().GetValue("Start"), Policies().GetValue("WriteProtect") });
+        Assert.Equal(Full, Choice(Open()));
+    }
+
+    [Fact]
+    public void ApplyNo_SavesNothing()
+    {
+        Apply(Open(), Disabled, "No");
+        Assert.Empty(Rows());
+        Assert.Equal(3, UsbStor().GetValue("Start"));
+    }
+}
