@@ -56,8 +56,9 @@ Friend Class TELLAVAN_frmScanOne
 		End Select
 	End Sub
 	
-	Private Sub Engine32_onVirusFound(ByRef nFileName As String, ByRef nFileInfo As TELLAVAN_FileInfo)
+	Private Sub Engine32_onVirusFound(ByRef nFileName As String, ByRef nFileInfo As TELLAVAN_FileInfo, ByRef arrv() As String) Handles Engine32.onVirusFound
 		On Error Resume Next
+		viri_FileVirus = viri_FileVirus + 1
 		
 		' Both branches count the same way. Any other action changes no counter, but the
 		' labels are still refreshed.
@@ -233,7 +234,7 @@ Friend Class TELLAVAN_frmScanOne
 	''' Raised for each file found. A blank name is not scanned, but the labels are still
 	''' refreshed.
 	''' </summary>
-	Private Sub SearchCls_onSearch(ByRef nFileName As String, ByRef nFileInfo As TELLAVAN_FileInfo)
+	Private Sub SearchCls_onSearch(ByRef nFileName As String, ByRef nFileInfo As TELLAVAN_FileInfo, ByRef stat As Boolean) Handles SearchCls.onSearch
 		On Error Resume Next
 		If curTerminate Then Exit Sub
 		AnimateText()

@@ -43,7 +43,7 @@ Partial Public Class frm_scan
     End Structure
 
 
-    Public WithEvents Engine32 As TELLAVAN_Engine32 ' - Class
+    Public WithEvents Engine32 As New TELLAVAN_Engine32 ' - Class
     Private EngineReg As TELLAVAN_RegEntry
     Dim en As New TELLAVAN_Engine32
     Public WithEvents SearchCls As TELLAVAN_FileSearch ' - Class
@@ -108,6 +108,29 @@ Partial Public Class frm_scan
 
 
     End Sub
+
+    Private Sub Engine32_onVirusFound(ByRef nFileName As String, ByRef nFileInfo As TELLAVAN_FileInfo, ByRef arrv() As String) Handles Engine32.onVirusFound
+        FileViruses = FileViruses + 1
+        lblvalue3.Text = CStr(FileViruses)
+        ViriOnCollect.Add(nFileName)
+    End Sub
+
+    Private Sub btnExec1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnExec1.Click
+        DoCmdScan("pause")
+    End Sub
+
+    Private Sub btnExec2_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnExec2.Click
+        DoCmdScan("stop")
+    End Sub
+
+    Private Sub frm_scan_DragEnter(ByVal sender As Object, ByVal e As DragEventArgs) Handles Me.DragEnter
+        If e.Data.GetDataPresent(DataFormats.FileDrop) Then e.Effect = DragDropEffects.Copy
+    End Sub
+
+    ' Hands the dropped paths on as the Files of the drop's data.
+    Private Sub frm_scan_DragDrop(ByVal sender As Object, ByVal e As DragEventArgs) Handles Me.DragDrop
+        Form_OLEDragDrop(New With {.Files = e.Data.GetData(DataFormats.FileDrop)}, 0, 0, 0, e.X, e.Y)
+    End Sub
     Private Sub SearchCls_onSearch(ByRef nFileName As String, ByRef nFileInfo As TELLAVAN_FileInfo, ByRef stat As Boolean) Handles SearchCls.onSearch
 
         On Error Resume Next
@@ -120,7 +143,7 @@ Partial Public Class frm_scan
             ' the labels.
             If Globalfunction.file_isFolder(Globalfunction.nPath(nFileInfo.FilePath) & nFileInfo.FileName) = 0 Then
 
-                en.CekOneFile(nFileName, 0, "")
+                Engine32.CekOneFile(nFileName, 0, "")
                 FileOnScan = FileOnScan + 1
 
             End If
@@ -403,7 +426,9 @@ L0:
     End Function
 
     Private Sub frm_scan_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        en.ClassIDApartement = Chr(0) & Chr(0) & Chr(0) & Chr(1) & Chr(1) & Chr(255)
+        Engine32.ClassIDApartement = Chr(0) & Chr(0) & Chr(0) & Chr(1) & Chr(1) & Chr(255)
+        UpdateTypeFile()
+        Me.AllowDrop = True
 
     End Sub
 

@@ -27,4 +27,15 @@ Public Class EngineTests
         Assert.False(engine.CekOneFile(Path.Combine(sDir, "clean.txt")))
         Assert.Equal({Path.Combine(sDir, "eicar.com") & "|Test File|EICAR-Test-File"}, found)
     End Sub
+
+    <Fact>
+    Public Sub New_WithoutDefinitionFiles_SaysItCannotLoadThem()
+        Dim vdf As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "virdef", "main.vdf")
+        File.Move(vdf, vdf & ".away")
+        Try
+            Assert.Equal("Can't load virus definition file, make sure you have correct files", AnswerMessageBox(Sub() Call New TELLAVAN_Engine32().ToString()))
+        Finally
+            File.Move(vdf & ".away", vdf)
+        End Try
+    End Sub
 End Class
