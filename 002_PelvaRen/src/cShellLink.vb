@@ -111,6 +111,7 @@ Imports System.Drawing
         Get
             Dim se As WIN32_FIND_DATA, stg As String
             stg = New String(vbNullChar, MAX_PATH)
+            link.GetPath(stg, MAX_PATH, se, 0)
             TargetFile = StrZToStr(stg)
         End Get
         Set(ByVal value As String)
