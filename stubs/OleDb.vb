@@ -7,15 +7,12 @@ Imports Mono.Data.Sqlite
 
 Namespace Global.System.Data.OleDb
     Public Class OleDbConnection
-        Implements IDisposable
         Friend ReadOnly Inner As New SqliteConnection()
+        Private ReadOnly jetConnectionString As String
 
-        Public Sub New(Optional ByVal connectionString As String = "")
-            Me.ConnectionString = connectionString
+        Public Sub New(ByVal connectionString As String)
+            jetConnectionString = connectionString
         End Sub
-
-        ' The Data Source path of a Jet connection string, quotes stripped and "\" turned to "/".
-        Public Property ConnectionString As String
 
         Public ReadOnly Property State As ConnectionState
             Get
@@ -23,9 +20,10 @@ Namespace Global.System.Data.OleDb
             End Get
         End Property
 
+        ' The Data Source path of the Jet connection string, quotes stripped and "\" turned to "/".
         ' As with Jet, a missing database file is an error.
         Public Sub Open()
-            Dim m As Match = Regex.Match(ConnectionString, "Data Source\s*=\s*([^;]*)", RegexOptions.IgnoreCase)
+            Dim m As Match = Regex.Match(jetConnectionString, "Data Source\s*=\s*([^;]*)", RegexOptions.IgnoreCase)
             Dim path As String = m.Groups(1).Value.Trim().Trim("'"c, """"c).Replace("\", "/")
             If Not IO.File.Exists(path) Then Throw New IO.FileNotFoundException("Could not find file '" & path & "'.", path)
             Inner.ConnectionString = "Data Source=" & path
@@ -35,15 +33,11 @@ Namespace Global.System.Data.OleDb
         Public Sub Close()
             Inner.Close()
         End Sub
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-            Inner.Dispose()
-        End Sub
     End Class
 
     ' Positional "?" parameters: the names are not bound, only the order.
     Public Class OleDbParameterCollection
-        Friend ReadOnly Inner As SqliteCommand
+        Private ReadOnly Inner As SqliteCommand
 
         Friend Sub New(ByVal command As SqliteCommand)
             Inner = command
@@ -57,26 +51,14 @@ Namespace Global.System.Data.OleDb
     End Class
 
     Public Class OleDbCommand
-        Friend ReadOnly Inner As New SqliteCommand()
-        Private conn As OleDbConnection
+        Friend ReadOnly Inner As SqliteCommand
 
-        Public Sub New(Optional ByVal cmdText As String = Nothing, Optional ByVal connection As OleDbConnection = Nothing)
-            Inner.CommandText = cmdText
-            Me.Connection = connection
+        Public Sub New(ByVal cmdText As String, ByVal connection As OleDbConnection)
+            Inner = New SqliteCommand(cmdText, connection.Inner)
             Parameters = New OleDbParameterCollection(Inner)
         End Sub
 
         Public ReadOnly Property Parameters As OleDbParameterCollection
-
-        Public Property Connection As OleDbConnection
-            Get
-                Return conn
-            End Get
-            Set(ByVal value As OleDbConnection)
-                conn = value
-                Inner.Connection = If(value Is Nothing, Nothing, value.Inner)
-            End Set
-        End Property
     End Class
 
     Public Class OleDbDataAdapter

@@ -5,20 +5,16 @@ Imports System.IO
 
 Namespace IShellLinkVB
     Public Enum BOOL
-        APIFALSE = 0
         APITRUE = 1
     End Enum
 
     Public Enum EShellLinkResolveFlags
         SLR_NO_UI = &H1
         SLR_ANY_MATCH = &H2
-        SLR_UPDATE = &H4
     End Enum
 
     Public Enum EShowWindowFlags
         SW_SHOWNORMAL = 1
-        SW_SHOWMAXIMIZED = 3
-        SW_SHOWMINNOACTIVE = 7
     End Enum
 
     Public Interface IPersistFileVB

@@ -34,8 +34,6 @@ namespace System.Management
 
         internal ManagementObjectCollection(List<ManagementObject> items) => this.items = items;
 
-        public int Count => items.Count;
-
         public IEnumerator GetEnumerator() => items.GetEnumerator();
     }
 
