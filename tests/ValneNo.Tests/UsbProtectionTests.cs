@@ -93,4 +93,30 @@ public class UsbProtectionTests : IDisposable
         Assert.Empty(Rows());
         Assert.Equal(3, UsbStor().GetValue("Start"));
     }
+
+    [Fact]
+    public void Help_HandsTheShippedHelpFileToTheDesktopsOpener()
+    {
+        var bin = Ui.NewFolder();
+        var opened = Path.Combine(bin, "opened");
+        File.WriteAllText(Path.Combine(bin, "xdg-open"), "#!/bin/sh\necho \"$1\" >> '" + opened + "'\n");
+        System.Diagnostics.Process.Start("chmod", "+x " + Path.Combine(bin, "xdg-open")).WaitForExit();
+        var path = Environment.GetEnvironmentVariable("PATH");
+        Environment.SetEnvironmentVariable("PATH", bin + ":" + path);
+        try
+        {
+            Ui.ClickOn(Open(), "help1");
+            var usb = new USB_drive();
+            usb.Show();
+            Ui.ClickOn(usb, "help1");
+            Assert.True(Ui.Pump(() => File.Exists(opened) && File.ReadAllLines(opened).Length == 2));
+        }
+        finally
+        {
+            Environment.SetEnvironmentVariable("PATH", path);
+        }
+        var help = Path.Combine(Application.StartupPath, "pelvatec antivirus help", "Pelvatec Antivirus Help.chm");
+        Assert.True(File.Exists(help));
+        Assert.Equal(new[] { help, help }, File.ReadAllLines(opened));
+    }
 }
