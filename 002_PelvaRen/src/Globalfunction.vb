@@ -21,10 +21,8 @@ Public Module Globalfunction
         FOF_ALLOWUNDO = &H40
     End Enum
 
-    ''' <summary>A tray entry: the window that gets its mouse messages, and the desktop's icon.</summary>
+    ''' <summary>A tray entry: the desktop's icon.</summary>
     Public Structure NOTIFYICONDATA
-        Dim hwnd As Integer
-        Dim szTip As String
         Dim Tray As NotifyIcon
     End Structure
 
@@ -112,8 +110,6 @@ Public Module Globalfunction
     Public Sub CreateTrayIcon(ByVal hWnd As Integer, ByRef nid As NOTIFYICONDATA, ByVal img As Image, ByVal sTip As String)
         DeleteTrayIcon(hWnd, nid)
         Dim hook As Control = Control.FromHandle(New IntPtr(hWnd))
-        nid.hwnd = hWnd
-        nid.szTip = sTip
         nid.Tray = New NotifyIcon With {.Text = sTip, .Icon = If(img Is Nothing, SystemIcons.Application, Icon.FromHandle(New Bitmap(img).GetHicon()))}
         AddHandler nid.Tray.MouseDoubleClick, Sub(sender, e) GetType(Control).GetMethod("OnMouseDown", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(hook, {New MouseEventArgs(e.Button, 2, WM_LBUTTONDBLCLK, 0, 0)})
         nid.Tray.Visible = True

@@ -79,7 +79,6 @@ namespace ValneNo
             // 
             this.button4.Location = new Point(205, 8);
             this.button4.Name = "button4";
-            this.button4.Size = new Size(98, 31);
             this.button4.Text = "Start";
             this.button4.Click += new EventHandler(this.button4_Click);
             // 
@@ -88,7 +87,6 @@ namespace ValneNo
             this.button2.Enabled = false;
             this.button2.Location = new Point(313, 8);
             this.button2.Name = "button2";
-            this.button2.Size = new Size(98, 31);
             this.button2.Text = "Pause";
             this.button2.Click += new EventHandler(this.button2_Click);
             // 
@@ -97,7 +95,6 @@ namespace ValneNo
             this.button3.Enabled = false;
             this.button3.Location = new Point(421, 8);
             this.button3.Name = "button3";
-            this.button3.Size = new Size(98, 31);
             this.button3.Text = "Stop";
             this.button3.Click += new EventHandler(this.button3_Click);
             // 
