@@ -25,11 +25,14 @@ public class UsbDriveTests : IDisposable
         return drive;
     }
 
+    /// <summary>Opens the removable-drive window as the scan window's Start does.</summary>
     private USB_drive Open()
     {
-        var usb = new USB_drive();
-        usb.Show();
-        return usb;
+        var scan = full_system_scan.staticVar;
+        scan.Show();
+        Ui.Find<ComboBox>(scan, "comboBox1").SelectedIndex = 2;
+        Ui.Click(scan, "button4");
+        return Application.OpenForms.OfType<USB_drive>().Single(f => f.Visible);
     }
 
     [Fact]
@@ -75,11 +78,23 @@ public class UsbDriveTests : IDisposable
         Assert.Equal("Plug removable device", Ui.Text(usb, "ComboBox1"));
 
         var scan = full_system_scan.staticVar;
-        Ui.Find<ComboBox>(scan, "comboBox1").SelectedIndex = 2;
         Ui.Click(usb, "Button2");
         Assert.True(usb.IsDisposed);
         Assert.True(Main.staticVar.Visible);
+        Application.DoEvents();
+        Assert.False(scan.Visible);
         Assert.Equal(0, Ui.Find<ComboBox>(scan, "comboBox1").SelectedIndex);
         Assert.Equal(new[] { true, false, false }, new[] { "button4", "button2", "button3" }.Select(b => Ui.Find<Button>(scan, b).Enabled));
+    }
+
+    [Fact]
+    public void Back_ReturnsToTheScanWindow()
+    {
+        var usb = Open();
+        Assert.False(full_system_scan.staticVar.Visible);
+        Ui.ClickOn(usb, "back1");
+        Assert.True(usb.IsDisposed);
+        Assert.True(Ui.Pump(() => full_system_scan.staticVar.Visible));
+        Assert.False(Main.staticVar.Visible);
     }
 }

@@ -110,6 +110,7 @@ public class UsbProtectionTests : IDisposable
             usb.Show();
             Ui.ClickOn(usb, "help1");
             Assert.True(Ui.Pump(() => File.Exists(opened) && File.ReadAllLines(opened).Length == 2));
+            usb.Close();
         }
         finally
         {

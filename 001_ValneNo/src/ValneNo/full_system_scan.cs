@@ -202,7 +202,10 @@ namespace ValneNo
             if (comboBox1.SelectedIndex == 2)
             {
                 Hide();
-                new USB_drive().Show();
+                USB_drive usb = new USB_drive();
+                // Back only closes USB_drive: this window comes back unless Cancel has shown Main.
+                usb.FormClosed += (s, a) => BeginInvoke(new Action(() => { if (!Main.staticVar.Visible) Show(); }));
+                usb.Show();
                 return;
             }
             Exfunction.DrvOnCollect = new ArrayList();
