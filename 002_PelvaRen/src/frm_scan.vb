@@ -93,6 +93,9 @@ Partial Public Class frm_scan
 
     Private Sub btnExec0_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnExec0.Click
 
+        ' A scan that is on keeps its own folders: Start goes on with it.
+        If btnExec0.Tag <> "" Then DoCmdScan("start", False) : Exit Sub
+
         DrvOnCollect = Nothing
         DrvOnCollect = New Collection
         DrvOnCollect.Add("F:\OTHERS")
@@ -290,6 +293,7 @@ Partial Public Class frm_scan
 
                     StartTickCount = GetTickCount
                     StateScan = "start"
+                    btnExec0.Tag = StateScan
 
                     If OnSelectDlg = vbOK Then
 
@@ -322,6 +326,7 @@ Partial Public Class frm_scan
                     tmrAnimate.Enabled = False
 
                     StateScan = "stop"
+                    btnExec0.Tag = ""
 
                     TotalElapsedMilliSec = TotalElapsedMilliSec + (GetTickCount - StartTickCount)
 
@@ -335,7 +340,7 @@ Partial Public Class frm_scan
                 Else
 
 
-                    StateScan = "pause"
+                    StateScan = "start"
                     SearchCls.PauseSearch = False
                     tmrAnimate.Enabled = True
 

@@ -61,25 +61,40 @@ Public Class WindowTests
     End Sub
 
     <Fact>
-    Public Sub ScanWindow_PauseHoldsTheScanAndStopEndsIt()
-        Dim drop As New DragEventArgs(New DataObject(DataFormats.FileDrop, {FolderOf(300, False)}), 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy)
+    Public Sub ScanWindow_PauseHoldsTheScan_StartGoesOn_StopEndsIt()
+        Dim drop As New DataObject(DataFormats.FileDrop, {FolderOf(50, False), FolderOf(2)})
         Dim frm As New frm_scan
         frm.Show()
         Dim status As String = Nothing, atPause As String = Nothing, afterWait As String = Nothing
+        Dim paused As TELLAVAN_FileSearch = Nothing
         Later(100, Sub() CType(Find(frm, "btnExec1"), Button).PerformClick())
         Later(500, Sub()
                        status = Find(frm, "lblFileName").Text
                        atPause = Find(frm, "lblvalue5").Text
+                       paused = frm.SearchCls
                    End Sub)
         Later(1100, Sub()
-                       afterWait = Find(frm, "lblvalue5").Text
-                       CType(Find(frm, "btnExec2"), Button).PerformClick()
-                   End Sub)
-        Raise(frm, "OnDragDrop", drop)
+                        afterWait = Find(frm, "lblvalue5").Text
+                        CType(Find(frm, "btnExec0"), Button).PerformClick()
+                    End Sub)
+        ' Ends a paused search that Start has left waiting, so that the drop returns.
+        Later(6000, Sub() paused.StopSearch = True)
+        Raise(frm, "OnDragDrop", New DragEventArgs(drop, 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy))
 
         Assert.Equal("Paused.", status)
         Assert.Equal(atPause, afterWait)
-        Assert.True(CInt(Find(frm, "lblvalue5").Text) < 300)
+        Assert.True(CInt(atPause) < 50)
+        Assert.Equal({"53", "1", "Completed."}, {Find(frm, "lblvalue5").Text, Find(frm, "lblvalue3").Text, Find(frm, "lblFileName").Text})
+
+        ' Once the scan has ended, Start begins a new one (of the folder it names, not here).
+        CType(Find(frm, "btnExec0"), Button).PerformClick()
+        Assert.Equal("0", Find(frm, "lblvalue5").Text)
+
+        drop = New DataObject(DataFormats.FileDrop, {FolderOf(50, False)})
+        Later(100, Sub() CType(Find(frm, "btnExec1"), Button).PerformClick())
+        Later(500, Sub() CType(Find(frm, "btnExec2"), Button).PerformClick())
+        Raise(frm, "OnDragDrop", New DragEventArgs(drop, 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy))
+        Assert.True(CInt(Find(frm, "lblvalue5").Text) < 50)
         Assert.Equal("Completed.", Find(frm, "lblFileName").Text)
         frm.Close()
     End Sub
