@@ -36,7 +36,7 @@ public class UsbDriveTests : IDisposable
     }
 
     [Fact]
-    public void ListsTheDrives_AndAddsALineForEachPlugAndUnplug()
+    public void ListsTheDrives_AndFollowsEachPlugAndUnplug()
     {
         string a = Drive("A"), b = Drive("B");
         var usb = Open();
@@ -44,9 +44,10 @@ public class UsbDriveTests : IDisposable
         Assert.Equal(new[] { a, b }, drives.Cast<string>());
 
         var c = Drive("C");
-        Assert.True(Ui.Pump(() => drives.Contains("Added " + c)));
+        Assert.True(Ui.Pump(() => drives.Contains(c)));
         Directory.Delete(a);
-        Assert.True(Ui.Pump(() => drives.Contains("Removed " + a)));
+        Assert.True(Ui.Pump(() => !drives.Contains(a)));
+        Assert.Equal(new[] { b, c }, drives.Cast<string>());
         usb.Close();
     }
 

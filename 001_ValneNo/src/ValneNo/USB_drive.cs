@@ -204,12 +204,15 @@ namespace ValneNo
             manage.StateChanged += DoStateChanged;
         }
         /// <summary>
-        /// Each state change appends a new line with the state as a prefix, so earlier entries are
-        /// never removed and a drive can appear more than once.
+        /// A plugged drive joins the list by its path and an unplugged one leaves it, so only
+        /// drives that are present can be chosen and scanned.
         /// </summary>
         private void DoStateChanged(UsbStateChangedEventArgs e)
         {
-           ComboBox1.Items.Add(e.State + " " + e.dirv1.ToString());
+           if (e.State == UsbStateChange.Added)
+               ComboBox1.Items.Add(e.dirv1.ToString());
+           else
+               ComboBox1.Items.Remove(e.dirv1.ToString());
         }
 
         private void Button2_Click(object sender, EventArgs e)
