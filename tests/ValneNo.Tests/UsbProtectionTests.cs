@@ -46,15 +46,18 @@ public class UsbProtectionTests : IDisposable
 
     private static string Choice(usb_dr form) => Enumerable.Range(1, 3).Select(i => Ui.Find<RadioButton>(form, "radioButton" + i)).Single(r => r.Checked).Text;
 
-    private static void Apply(usb_dr form, string choice, string answer)
+    /// <summary>Chooses, clicks Apply, answers the confirmation, and gives the last message.</summary>
+    private static string Apply(usb_dr form, string choice, string answer = "Yes")
     {
         Enumerable.Range(1, 3).Select(i => Ui.Find<RadioButton>(form, "radioButton" + i)).Single(r => r.Text == choice).Checked = true;
         using (var boxes = new MessageBoxes(answer, "OK"))
         {
             Ui.Click(form, "button2");
-            Assert.StartsWith("In order to enable new setting", boxes.Texts.Last());
+            return boxes.Texts.Last();
         }
     }
+
+    private const string Reconnect = "In order to enable new setting please reconnect your USB storage devices or restart your computer";
 
     [Fact]
     public void Opening_ShowsTheRegistryPolicy_UnlessAChoiceIsSaved()
@@ -72,15 +75,15 @@ public class UsbProtectionTests : IDisposable
     public void ApplyYes_KeepsOneRowAndSetsTheRegistry()
     {
         var form = Open();
-        Apply(form, ReadOnly, "Yes");
+        Assert.Equal(Reconnect, Apply(form, ReadOnly));
         Assert.Equal(new[] { ReadOnly }, Rows());
         Assert.Equal(new object[] { 3, 1 }, new[] { UsbStor().GetValue("Start"), Policies().GetValue("WriteProtect") });
 
-        Apply(form, Disabled, "Yes");
+        Assert.Equal(Reconnect, Apply(form, Disabled));
         Assert.Equal(new[] { Disabled }, Rows());
         Assert.Equal(4, UsbStor().GetValue("Start"));
 
-        Apply(form, Full, "Yes");
+        Assert.Equal(Reconnect, Apply(form, Full));
         Assert.Equal(new[] { Full }, Rows());
         Assert.Equal(new object[] { 3, 0 }, new[] { UsbStor().GetValue("Start"), Policies().GetValue("WriteProtect") });
         Assert.Equal(Full, Choice(Open()));
@@ -89,8 +92,21 @@ public class UsbProtectionTests : IDisposable
     [Fact]
     public void ApplyNo_SavesNothing()
     {
-        Apply(Open(), Disabled, "No");
+        Assert.Equal("Apply changes?", Apply(Open(), Disabled, "No"));
         Assert.Empty(Rows());
+        Assert.Equal(3, UsbStor().GetValue("Start"));
+    }
+
+    [Fact]
+    public void ApplyError_IsShown_AndTheNextApplyWorks()
+    {
+        var form = Open();
+        Apply(form, ReadOnly);
+        Registry.LocalMachine.DeleteSubKeyTree(@"SYSTEM\CurrentControlSet\Services\USBSTOR");
+        Assert.Equal("Error Occured While Processing....Please Try Again", Apply(form, Full));
+
+        UsbStor().SetValue("Start", 4, RegistryValueKind.DWord);
+        Assert.Equal(Reconnect, Apply(form, Full));
         Assert.Equal(3, UsbStor().GetValue("Start"));
     }
 

@@ -39,101 +39,106 @@ namespace ValneNo
             DialogResult result = MessageBox.Show("Apply changes?", "Confirm", MessageBoxButtons.YesNo, MessageBoxIcon.Question);
             con.ConnectionString = "PROVIDER=Microsoft.Jet.OLEDB.4.0;Data Source=" + Application.StartupPath + "\\anti_vir.mdb";
             con.Open();
-            OleDbDataAdapter da = new OleDbDataAdapter("select * from usb_drive", con);
-            DataSet ds = new DataSet();
-            da.Fill(ds, "usb_drive");
-            DataTable dataTable = new DataTable();
-            dataTable = ds.Tables[0];
-            // The table holds at most one setting row. An empty table gets an insert and any other
-            // table gets an update.
-            if (dataTable.Rows.Count == 0)
+            try
             {
-                if (result == DialogResult.Yes)
+                OleDbDataAdapter da = new OleDbDataAdapter("select * from usb_drive", con);
+                DataSet ds = new DataSet();
+                da.Fill(ds, "usb_drive");
+                DataTable dataTable = new DataTable();
+                dataTable = ds.Tables[0];
+                // The table holds at most one setting row. An empty table gets an insert and any other
+                // table gets an update.
+                if (dataTable.Rows.Count == 0)
                 {
-                    try
+                    if (result == DialogResult.Yes)
                     {
+                        try
                         {
-                            cmd = new OleDbCommand();
-                            cmd.Connection = con;
-                            cmd.CommandType = CommandType.Text;
-                            if (radioButton2.Checked == true)
                             {
-                                // The stored text is the radio button's caption, which usb_dr_Load
-                                // compares against literal strings.
-                                cmd.CommandText = "Insert into usb_drive(check_status) values (?)";
-                                cmd.Parameters.AddWithValue("@check_status", radioButton2.Text);
-                                cmd.ExecuteNonQuery();
-                                // Read-only still needs the driver enabled; write protection alone
-                                // is not enough if the service is disabled.
-                                USB_enableAllStorageDevices();
-                                USB_enableWriteProtect();
-                            }
-                            else if (radioButton3.Checked == true)
-                            {
-                                cmd.CommandText = "Insert into usb_drive(check_status) values (?)";
-                                cmd.Parameters.AddWithValue("@check_status", radioButton3.Text);
-                                cmd.ExecuteNonQuery();
-                                USB_disableAllStorageDevices();
-                            }
-                            else
-                            {
-                                cmd.CommandText = "Insert into usb_drive(check_status) values (?) ";
-                                cmd.Parameters.AddWithValue("@check_status", radioButton1.Text);
-                                cmd.ExecuteNonQuery();
-                                USB_enableAllStorageDevices();
-                                USB_disableWriteProtect();
+                                cmd = new OleDbCommand();
+                                cmd.Connection = con;
+                                cmd.CommandType = CommandType.Text;
+                                if (radioButton2.Checked == true)
+                                {
+                                    // The stored text is the radio button's caption, which usb_dr_Load
+                                    // compares against literal strings.
+                                    cmd.CommandText = "Insert into usb_drive(check_status) values (?)";
+                                    cmd.Parameters.AddWithValue("@check_status", radioButton2.Text);
+                                    cmd.ExecuteNonQuery();
+                                    // Read-only still needs the driver enabled; write protection alone
+                                    // is not enough if the service is disabled.
+                                    USB_enableAllStorageDevices();
+                                    USB_enableWriteProtect();
+                                }
+                                else if (radioButton3.Checked == true)
+                                {
+                                    cmd.CommandText = "Insert into usb_drive(check_status) values (?)";
+                                    cmd.Parameters.AddWithValue("@check_status", radioButton3.Text);
+                                    cmd.ExecuteNonQuery();
+                                    USB_disableAllStorageDevices();
+                                }
+                                else
+                                {
+                                    cmd.CommandText = "Insert into usb_drive(check_status) values (?) ";
+                                    cmd.Parameters.AddWithValue("@check_status", radioButton1.Text);
+                                    cmd.ExecuteNonQuery();
+                                    USB_enableAllStorageDevices();
+                                    USB_disableWriteProtect();
+                                }
+                                MessageBox.Show("In order to enable new setting please reconnect your USB storage devices or restart your computer", "Information", MessageBoxButtons.OK, MessageBoxIcon.Information);
                             }
                         }
-                    }
-                    catch
-                    {
-                        MessageBox.Show("Error Occured While Processing....Please Try Again", "PELVATEC Antivirus", MessageBoxButtons.OK, MessageBoxIcon.Error);
+                        catch
+                        {
+                            MessageBox.Show("Error Occured While Processing....Please Try Again", "PELVATEC Antivirus", MessageBoxButtons.OK, MessageBoxIcon.Error);
+                        }
                     }
                 }
-                // This shows even when the user chose "No" or the insert failed.
-                MessageBox.Show("In order to enable new setting please reconnect your USB storage devices or restart your computer", "Information", MessageBoxButtons.OK, MessageBoxIcon.Information);
-            }
-            else
-            {
-                // This branch has no try/catch, so a database or registry error here propagates
-                // from the click handler and leaves the connection open.
-                if (result == DialogResult.Yes)
+                else
                 {
-                    cmd = new OleDbCommand();
-                    cmd.Connection = con;
-                    cmd.CommandType = CommandType.Text;
-                    if (radioButton1.Checked == true)
+                    if (result == DialogResult.Yes)
                     {
-                        // This update has no WHERE clause, so every row in usb_drive gets the same
-                        // status.
-                        cmd.CommandText = "update usb_drive set check_status = ?";
-                        cmd.Parameters.AddWithValue("@check_status", radioButton1.Text);
-                        cmd.ExecuteNonQuery();
-                        USB_enableAllStorageDevices();
-                        USB_disableWriteProtect();
-                    }
-                    else if (radioButton2.Checked == true)
-                    {
-                        cmd.CommandText = "update usb_drive set check_status = ?";
-                        cmd.Parameters.AddWithValue("@check_status", radioButton2.Text);
-                        cmd.ExecuteNonQuery();
-                        USB_enableAllStorageDevices();
-                        USB_enableWriteProtect();
-                    }
-                    else if (radioButton3.Checked == true)
-                    {
-                        cmd.CommandText = "update usb_drive set check_status = ?";
-                        cmd.Parameters.AddWithValue("@check_status", radioButton3.Text);
-                        cmd.ExecuteNonQuery();
-                        USB_disableAllStorageDevices();
-                    }
+                        cmd = new OleDbCommand();
+                        cmd.Connection = con;
+                        cmd.CommandType = CommandType.Text;
+                        if (radioButton1.Checked == true)
+                        {
+                            // This update has no WHERE clause, so every row in usb_drive gets the same
+                            // status.
+                            cmd.CommandText = "update usb_drive set check_status = ?";
+                            cmd.Parameters.AddWithValue("@check_status", radioButton1.Text);
+                            cmd.ExecuteNonQuery();
+                            USB_enableAllStorageDevices();
+                            USB_disableWriteProtect();
+                        }
+                        else if (radioButton2.Checked == true)
+                        {
+                            cmd.CommandText = "update usb_drive set check_status = ?";
+                            cmd.Parameters.AddWithValue("@check_status", radioButton2.Text);
+                            cmd.ExecuteNonQuery();
+                            USB_enableAllStorageDevices();
+                            USB_enableWriteProtect();
+                        }
+                        else if (radioButton3.Checked == true)
+                        {
+                            cmd.CommandText = "update usb_drive set check_status = ?";
+                            cmd.Parameters.AddWithValue("@check_status", radioButton3.Text);
+                            cmd.ExecuteNonQuery();
+                            USB_disableAllStorageDevices();
+                        }
 
-                    MessageBox.Show("In order to enable new setting please reconnect your USB storage devices or restart your computer", "Information", MessageBoxButtons.OK, MessageBoxIcon.Information);
+                        MessageBox.Show("In order to enable new setting please reconnect your USB storage devices or restart your computer", "Information", MessageBoxButtons.OK, MessageBoxIcon.Information);
+                    }
                 }
             }
-            // Close is skipped if an exception escapes above, and the next Open on the shared
-            // connection then fails.
-            con.Close();
+            catch
+            {
+                MessageBox.Show("Error Occured While Processing....Please Try Again", "PELVATEC Antivirus", MessageBoxButtons.OK, MessageBoxIcon.Error);
+            }
+            finally
+            {
+                con.Close();
+            }
         }
         private void usb_dr_Load(object sender, EventArgs e)
         {
@@ -178,11 +183,14 @@ namespace ValneNo
                         radioButton3.Checked = true;
                     }
                 }
-                con.Close();
             }
             catch
             {
                 MessageBox.Show("Error Occured While Processing....Please Try Again", "PELVATEC Antivirus", MessageBoxButtons.OK, MessageBoxIcon.Error);
+            }
+            finally
+            {
+                con.Close();
             }
         }
         private void USB_getStatus()
@@ -197,14 +205,22 @@ namespace ValneNo
                     this.radioButton2.Checked = true;
                 else
                     this.radioButton1.Checked = true;
+                Regedit.Close();
             }
             catch (NullReferenceException)
             {
                 // Opening HKLM for writing needs administrator rights; without them this throws
-                // inside the catch block and nothing handles it.
-                Regedit = Registry.LocalMachine.OpenSubKey(@"SYSTEM\CurrentControlSet\Control", true);
-                Regedit.CreateSubKey("StorageDevicePolicies");
-                Regedit.Close();
+                // and the error is shown.
+                try
+                {
+                    Regedit = Registry.LocalMachine.OpenSubKey(@"SYSTEM\CurrentControlSet\Control", true);
+                    Regedit.CreateSubKey("StorageDevicePolicies");
+                    Regedit.Close();
+                }
+                catch (Exception)
+                {
+                    MessageBox.Show("Error Occured While Processing....Please Try Again", "PELVATEC Antivirus", MessageBoxButtons.OK, MessageBoxIcon.Error);
+                }
             }
             catch (Exception)
             {
@@ -218,27 +234,36 @@ namespace ValneNo
                 if (Convert.ToInt16(Regedit.GetValue("Start", null)) == 4)
                 {
                     this.radioButton3.Checked = true;
+                    Regedit.Close();
                     // Returning early skips nothing else here; it only ends the check.
                     return;
                 }
+                Regedit.Close();
             }
             catch (NullReferenceException)
             {
-                Regedit = Registry.LocalMachine.OpenSubKey(@"SYSTEM\CurrentControlSet\Services", true);
-                // A missing UsbStor key is recreated with a default service entry, so the enable
-                // and disable methods can open it later.
-                Regedit.CreateSubKey("USBSTOR");
-                Regedit = Registry.LocalMachine.OpenSubKey(@"SYSTEM\CurrentControlSet\Services\UsbStor", true);
-                Regedit.SetValue("Type", 1, RegistryValueKind.DWord);
-                // Start 3 is manual start, the default that lets the driver load when a device is
-                // attached.
-                Regedit.SetValue("Start", 3, RegistryValueKind.DWord);
-                // ExpandString lets Windows resolve the relative driver path against the system
-                // root.
-                Regedit.SetValue("ImagePath", @"system32\drivers\usbstor.sys", RegistryValueKind.ExpandString);
-                Regedit.SetValue("ErrorControl", 1, RegistryValueKind.DWord);
-                Regedit.SetValue("DisplayName", "USB Mass Storage Driver", RegistryValueKind.String);
-                Regedit.Close();
+                try
+                {
+                    Regedit = Registry.LocalMachine.OpenSubKey(@"SYSTEM\CurrentControlSet\Services", true);
+                    // A missing UsbStor key is recreated with a default service entry, so the enable
+                    // and disable methods can open it later.
+                    Regedit.CreateSubKey("USBSTOR");
+                    Regedit = Registry.LocalMachine.OpenSubKey(@"SYSTEM\CurrentControlSet\Services\UsbStor", true);
+                    Regedit.SetValue("Type", 1, RegistryValueKind.DWord);
+                    // Start 3 is manual start, the default that lets the driver load when a device is
+                    // attached.
+                    Regedit.SetValue("Start", 3, RegistryValueKind.DWord);
+                    // ExpandString lets Windows resolve the relative driver path against the system
+                    // root.
+                    Regedit.SetValue("ImagePath", @"system32\drivers\usbstor.sys", RegistryValueKind.ExpandString);
+                    Regedit.SetValue("ErrorControl", 1, RegistryValueKind.DWord);
+                    Regedit.SetValue("DisplayName", "USB Mass Storage Driver", RegistryValueKind.String);
+                    Regedit.Close();
+                }
+                catch (Exception)
+                {
+                    MessageBox.Show("Error Occured While Processing....Please Try Again", "PELVATEC Antivirus", MessageBoxButtons.OK, MessageBoxIcon.Error);
+                }
             }
             catch (Exception)
             {
@@ -278,7 +303,7 @@ namespace ValneNo
             if (Regedit == null)
             {
                 // The key is created first because OpenSubKey returns null for a missing key.
-                Registry.LocalMachine.CreateSubKey(@"SYSTEM\CurrentControlSet\Control\StorageDevicePolicies", RegistryKeyPermissionCheck.ReadWriteSubTree);
+                Registry.LocalMachine.CreateSubKey(@"SYSTEM\CurrentControlSet\Control\StorageDevicePolicies", RegistryKeyPermissionCheck.ReadWriteSubTree).Close();
                 Regedit = Registry.LocalMachine.OpenSubKey(@"SYSTEM\CurrentControlSet\Control\StorageDevicePolicies", true);
                 Regedit.SetValue("WriteProtect", 1, RegistryValueKind.DWord);
             }
@@ -291,6 +316,7 @@ namespace ValneNo
                     Regedit.SetValue("WriteProtect", 1, RegistryValueKind.DWord);
                 }
             }
+            Regedit.Close();
         }
 
         private void USB_disableWriteProtect()
