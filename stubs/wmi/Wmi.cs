@@ -28,13 +28,16 @@ namespace System.Management
     {
     }
 
-    public class ManagementObjectCollection : IEnumerable
+    public class ManagementObjectCollection : IEnumerable, IDisposable
     {
         private readonly List<ManagementObject> items;
 
         internal ManagementObjectCollection(List<ManagementObject> items) => this.items = items;
 
         public IEnumerator GetEnumerator() => items.GetEnumerator();
+
+        // The objects are read from files up front: there is nothing to release.
+        public void Dispose() { }
     }
 
     public class ManagementObjectSearcher

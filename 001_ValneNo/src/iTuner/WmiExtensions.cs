@@ -10,11 +10,14 @@ namespace iTuner
         public static ManagementObject First(this ManagementObjectSearcher searcher)
         {
             ManagementObject retVal = null;
-            foreach (ManagementObject curObj in searcher.Get())
+            using (ManagementObjectCollection results = searcher.Get())
             {
-                retVal = curObj;
-                // Stops after one item so the rest of the results are not walked.
-                break;
+                foreach (ManagementObject curObj in results)
+                {
+                    retVal = curObj;
+                    // Stops after one item so the rest of the results are not walked.
+                    break;
+                }
             }
             return retVal;
         }
