@@ -37,6 +37,7 @@ public class WindowsTests
     {
         var main = new Main();
         main.Show();
+        Assert.False(Ui.Find<Control>(main, "minimisebtn").Bounds.IntersectsWith(Ui.Find<Control>(main, "close").Bounds));
         using (var boxes = new MessageBoxes("No"))
         {
             Ui.ClickOn(main, "close");
