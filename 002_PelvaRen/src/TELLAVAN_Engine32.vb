@@ -12,7 +12,7 @@ Imports System.Windows.Forms
 Public Event onVirusFound(ByRef nFileName As String, ByRef nFileInfo As TELLAVAN_FileInfo, ByRef arrv() As String)
 Public Event onEngineError(ByRef nstr As String)
 Public cnn() As OleDbConnection
-Dim ColSol As Collection
+Dim ColSol As New Collection
 Private Declare Function GetActiveWindow Lib "user32" () As Long
 Private Declare Function GetWindowText& Lib "user32" Alias "GetWindowTextA" (ByVal hwnd&, ByVal lpString$, ByVal cch&)
 Private Declare Function GetWindowTextLength& Lib "user32" Alias "GetWindowTextLengthA" (ByVal hwnd&)
@@ -67,7 +67,7 @@ file = New TELLAVAN_FileInfo
 Dim MD5H As New MD5CryptoServiceProvider
 Dim f As New FileStream( _
    FileName, FileMode.Open, FileAccess.Read, _
-   FileShare.Inheritable)
+   FileShare.ReadWrite)
 MD5H.ComputeHash(f)
 md5 = MD5H.Hash
 'ngonvert hash md5 ke string
@@ -130,7 +130,7 @@ file = New TELLAVAN_FileInfo
 Dim MD5H As New MD5CryptoServiceProvider
 Dim f As New FileStream( _
    FileName, FileMode.Open, FileAccess.Read, _
-   FileShare.Inheritable)
+   FileShare.ReadWrite)
 MD5H.ComputeHash(f)
 md5 = MD5H.Hash
 'convert hash md5 to string
@@ -185,7 +185,7 @@ End Function
 Public Function AddToSolution(ByRef nVirusID() As Byte) As Boolean
 If Not var_ClassID Then Exit Function
 On Error GoTo s_err
-ColSol.Add(nVirusID, , nVirusID)
+ColSol.Add(nVirusID, Encoding.Unicode.GetString(nVirusID))
 AddToSolution = True
 s_err:
 End Function
@@ -193,8 +193,10 @@ Public Function dele_virus(ByRef filename As String) As Boolean
 On Error Resume Next
 SetFileAttributes(filename, FILE_ATTRIBUTE.FILE_ATTRIBUTE_NORMAL)
 Dim hasil As Boolean = IIf(ShellWinFile(opFileWindows.FO_DELETE, FOF_FILES.FOF_ALLOWUNDO, filename) = 0, True, False)
+dele_virus = hasil
 End Function
 Public Function QuarantineFile(ByRef virus As String, ByRef FileName As String) As Boolean
+On Error GoTo q_err
   Sleep(&H64)
       Dim FS1() As Byte
       Dim FS2() As Byte
@@ -219,8 +221,6 @@ Public Function QuarantineFile(ByRef virus As String, ByRef FileName As String) 
       FileGet(1, FS2)
       FileClose(1)
       
-      Kill(FileName)
-      
       header = New String(vbNullChar, Len(FileName) + Len(virus) + 2)
       header = virus & vbNullChar & FileName & vbNullChar & vbNullChar
       headersize = Len(header)
@@ -231,11 +231,15 @@ Public Function QuarantineFile(ByRef virus As String, ByRef FileName As String) 
       FilePut(1, FS2)
       FilePut(1, FS1)
       FileClose(1)
+      Kill(FileName)
       ReDim FS1(0 To 0)
       ReDim FS2(0 To 0)
       QuarantineFile = True
 Else
 End If
+Exit Function
+q_err:
+FileClose(1)
 End Function
 Public Function RestoreFiles(ByRef FileName As String, Optional ByRef hWnd As Int32 = 0) As Boolean
 If Not var_ClassID Then Exit Function
@@ -276,6 +280,7 @@ b_cat:
       FileGet(1, FS1, part2 + Len(header) + 4)
       FileClose(1)
       If FOs <> "" Then ff(1) = FOs
+      If isFileExists(ff(1)) Then Kill(ff(1))
       FileOpen(2, ff(1), OpenMode.Binary, OpenAccess.Write)
       FilePut(2, FS1)
       FilePut(2, FS2)
@@ -322,8 +327,9 @@ Next
 If Tot = 0 Then Exit Function
 ReDim ret(Tot)
 Dim nString(Tot) As String
+Tot = 0
 For I = 0 To UBound(nFind)
-   If Trim(nFind(I)) <> "" Then nString(I) = nFind(I)
+   If Trim(nFind(I)) <> "" Then nString(Tot) = nFind(I) : Tot = Tot + 1
 Next
 Dim keluar_virus As Boolean = False
 FileOpen(1, FileName, OpenMode.Binary, OpenAccess.Read)
@@ -336,7 +342,7 @@ For ds = 0 To UBound(ret)
          ret(ds) = True
       End If
    End If
-   If ret(0) = False Then
+   If Array.IndexOf(ret, False) < 0 Then
       keluar_virus = True
       Exit For
    End If

@@ -25,7 +25,10 @@ Public Class EngineTests
 
         Assert.True(engine.CekOneFile(Path.Combine(sDir, "eicar.com")))
         Assert.False(engine.CekOneFile(Path.Combine(sDir, "clean.txt")))
-        Assert.Equal({Path.Combine(sDir, "eicar.com") & "|Test File|EICAR-Test-File"}, found)
+        Using openElsewhere As New FileStream(Path.Combine(sDir, "eicar.com"), FileMode.Open, FileAccess.ReadWrite, FileShare.ReadWrite)
+            Assert.True(engine.CekOneFile(Path.Combine(sDir, "eicar.com")))
+        End Using
+        Assert.Equal({Path.Combine(sDir, "eicar.com") & "|Test File|EICAR-Test-File"}, found.Distinct())
     End Sub
 
     <Fact>
