@@ -318,9 +318,9 @@ Partial Public Class frm_scan
 
                     If StateScan = "stop" Then
                         lblFileName.Text = "Aborted by user."
+                    Else
+                        lblFileName.Text = "Completed."
                     End If
-
-                    lblFileName.Text = "Completed."
                     lblDirectory.Text = ""
 
                     tmrAnimate.Enabled = False

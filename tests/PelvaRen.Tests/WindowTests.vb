@@ -95,7 +95,7 @@ Public Class WindowTests
         Later(500, Sub() CType(Find(frm, "btnExec2"), Button).PerformClick())
         Raise(frm, "OnDragDrop", New DragEventArgs(drop, 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy))
         Assert.True(CInt(Find(frm, "lblvalue5").Text) < 50)
-        Assert.Equal("Completed.", Find(frm, "lblFileName").Text)
+        Assert.Equal("Aborted by user.", Find(frm, "lblFileName").Text)
         frm.Close()
     End Sub
 End Class
