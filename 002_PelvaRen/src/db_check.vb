@@ -27,7 +27,6 @@ Module db_check
             dt = New DataTable
             dt = ds.Tables(0)
             i = dt.Rows.Count
-            con.Close()
             ' Nothing equals 0 here, so any matching row returns True.
             If i <> Nothing Then
                 Return True
@@ -35,6 +34,8 @@ Module db_check
                 Return False
             End If
         Catch ex As Exception
+        Finally
+            con.Close()
         End Try
     End Function
 
@@ -54,13 +55,14 @@ Module db_check
             dt = New DataTable
             dt = ds.Tables(0)
             i = dt.Rows.Count
-            con.Close()
             If i <> Nothing Then
                 Return True
             Else
                 Return False
             End If
         Catch ex As Exception
+        Finally
+            con.Close()
         End Try
     End Function
 End Module

@@ -62,6 +62,19 @@ Public Class SearchTests
     End Sub
 
     <Fact>
+    Public Sub ExclusionChecks_GoOnAfterAFailedQuery()
+        AntiVirDb("alter table ex_extension rename to ex_extension_away")
+        Try
+            Assert.False(db_check.file_exclud_ext("tmp"))
+            Assert.False(db_check.file_exclud(sDir))
+        Finally
+            AntiVirDb("alter table ex_extension_away rename to ex_extension")
+        End Try
+        AntiVirDb("insert into ex_extension(extension_file) values (?)", "TMP")
+        Assert.True(db_check.file_exclud_ext("tmp"))
+    End Sub
+
+    <Fact>
     Public Sub StopSearch_EndsTheWalk()
         AddHandler search.onSearch, Sub(ByRef f As String, ByRef i As TELLAVAN_FileInfo, ByRef s As Boolean) search.StopSearch = True
         search.DoCmdSearchFile(sDir, True)
