@@ -12,7 +12,7 @@ Imports System.Drawing
 <ProgId("cShellLink_NET.cShellLink")> Public Class cShellLink
     Private Structure UUID
         Dim Data1 As Integer
-        Dim Data2 As Integer
+        Dim Data2 As Short
         Dim Data3 As Short
         <VBFixedArray(7)> Dim Data4() As Byte
 
@@ -30,11 +30,11 @@ Imports System.Drawing
 
         Dim cbSizeOfStruct As Integer
 
+        Dim picType As Integer
+
         Dim hGdiObj As Integer
 
         Dim hPalOrXYExt As Integer
-
-        Dim picType As Integer
 
     End Structure
     ''' <summary>
@@ -57,6 +57,7 @@ Imports System.Drawing
     Private Const SW_MAXIMIZE As Short = 3
 
     Private Const MAX_PATH As Short = 260
+    Private Const PICTYPE_ICON As Integer = 3
     Private Declare Function ExtractIcon Lib "shell32.dll" Alias "ExtractIconA" (ByVal hInst As Integer, ByVal lpszExeFileName As String, ByVal nIconIndex As Integer) As Integer
 
     Private Declare Function GetFullPathName Lib "kernel32" Alias "GetFullPathNameA" (ByVal lpFileName As String, ByVal nBufferLength As Integer, ByVal lpBuffer As String, ByVal lpFilePart As String) As Integer
@@ -186,12 +187,12 @@ Imports System.Drawing
 
     Public Property HotKey() As Keys
         Get
-            HotKey = CType(link.Hotkey, Keys)
+            ' The key code is in the low byte and the modifiers in the high byte, in the order
+            ' Shift, Ctrl, Alt of Keys.Shift, Keys.Control and Keys.Alt.
+            HotKey = CType((link.Hotkey And &HFF) Or ((link.Hotkey And &HFF00) << 8), Keys)
         End Get
         Set(ByVal value As Keys)
-            ' CShort throws an overflow error for Keys values above 32767, so modifier flags such
-            ' as Keys.Control cannot pass here.
-            link.Hotkey = CShort(value)
+            link.Hotkey = CShort((value And Keys.KeyCode) Or ((value And Keys.Modifiers) >> 8))
         End Set
     End Property
 
@@ -311,13 +312,14 @@ Oops:
         With uPic
             ' Four Integer fields make Len report 16 bytes.
             .cbSizeOfStruct = VB.Len(uPic)
+            .picType = PICTYPE_ICON
             .hGdiObj = hIcon 'icon
         End With
 
         With iUnk
             .Initialize()
             .Data1 = &H7BF80980
-            .Data2 = &HBF32
+            .Data2 = &HBF32S
             .Data3 = &H101A
             .Data4(0) = &H8B
             .Data4(1) = &HBB

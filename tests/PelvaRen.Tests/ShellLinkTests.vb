@@ -6,12 +6,15 @@ Public Class ShellLinkTests
         Dim sDir As String = EngineTests.NewFolder()
         Dim sTarget As String = Path.Combine(sDir, "target.txt")
         File.WriteAllText(sTarget, "target")
-        Dim link As New cShellLink With {.TargetFile = sTarget, .Arguments = "/scan", .Description = "Scan it", .WorkingDirectory = sDir}
+        Dim link As New cShellLink With {.TargetFile = sTarget, .Arguments = "/scan", .Description = "Scan it", .WorkingDirectory = sDir, .HotKey = Keys.Control Or Keys.F5}
         link.Save(Path.Combine(sDir, "target.lnk"))
+        ' The shell keeps Ctrl in the high byte (2) and the key code in the low byte (&H74).
+        Assert.Contains("Hotkey=" & &H274, File.ReadAllLines(Path.Combine(sDir, "target.lnk")))
 
         Dim back As New cShellLink
         Assert.True(back.Resolve(Path.Combine(sDir, "target.lnk")))
         Assert.Equal({sTarget, "/scan", "Scan it", sDir}, {back.TargetFile, back.Arguments, back.Description, back.WorkingDirectory})
+        Assert.Equal(Keys.Control Or Keys.F5, back.HotKey)
     End Sub
 
     <Fact>
