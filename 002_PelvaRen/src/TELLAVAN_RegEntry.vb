@@ -7,9 +7,13 @@ Imports Microsoft.VisualBasic.Compatibility.VB6
     Private Declare Function RegCreateKey Lib "advapi32.dll" Alias "RegCreateKeyA" (ByVal hKey As Int32, ByVal lpSubKey As String, ByRef phkResult As Int32) As Int32
     Private Declare Function RegDeleteValue Lib "advapi32.dll" Alias "RegDeleteValueA" (ByVal hKey As Int32, ByVal lpValueName As String) As Int32
     Private Declare Function RegOpenKey Lib "advapi32.dll" Alias "RegOpenKeyA" (ByVal hKey As Int32, ByVal lpSubKey As String, ByRef phkResult As Int32) As Int32
-    Private Declare Function RegQueryValueEx Lib "advapi32.dll" Alias "RegQueryValueExA" (ByVal hKey As Int32, ByVal lpValueName As String, ByVal lpReserved As Int32, ByRef lpType As Int32, ByRef lpData As Object, ByRef lpcbData As Int32) As Int32
-    Private Declare Function RegSetValueEx Lib "advapi32.dll" Alias "RegSetValueExA" (ByVal hKey As Int32, ByVal lpValueName As String, ByVal Reserved As Int32, ByVal dwType As Int32, ByRef lpData As Object, ByVal cbData As Int32) As Int32
-    Private Declare Function RegEnumValue Lib "advapi32.dll" Alias "RegEnumValueA" (ByVal hKey As Int32, ByVal dwIndex As Int32, ByVal lpValueName As String, ByRef lpcbValueName As Int32, ByVal lpReserved As Int32, ByRef lpType As Int32, ByRef lpData As Object, ByRef lpcbData As Int32) As Int32
+    Private Declare Function RegQueryValueEx Lib "advapi32.dll" Alias "RegQueryValueExA" (ByVal hKey As Int32, ByVal lpValueName As String, ByVal lpReserved As Int32, ByRef lpType As Int32, ByVal lpData As String, ByRef lpcbData As Int32) As Int32
+    Private Declare Function RegQueryValueEx Lib "advapi32.dll" Alias "RegQueryValueExA" (ByVal hKey As Int32, ByVal lpValueName As String, ByVal lpReserved As Int32, ByRef lpType As Int32, ByRef lpData As Byte, ByRef lpcbData As Int32) As Int32
+    Private Declare Function RegQueryValueEx Lib "advapi32.dll" Alias "RegQueryValueExA" (ByVal hKey As Int32, ByVal lpValueName As String, ByVal lpReserved As Int32, ByRef lpType As Int32, ByRef lpData As Int32, ByRef lpcbData As Int32) As Int32
+    Private Declare Function RegSetValueEx Lib "advapi32.dll" Alias "RegSetValueExA" (ByVal hKey As Int32, ByVal lpValueName As String, ByVal Reserved As Int32, ByVal dwType As Int32, ByVal lpData As String, ByVal cbData As Int32) As Int32
+    Private Declare Function RegSetValueEx Lib "advapi32.dll" Alias "RegSetValueExA" (ByVal hKey As Int32, ByVal lpValueName As String, ByVal Reserved As Int32, ByVal dwType As Int32, ByRef lpData As Byte, ByVal cbData As Int32) As Int32
+    Private Declare Function RegSetValueEx Lib "advapi32.dll" Alias "RegSetValueExA" (ByVal hKey As Int32, ByVal lpValueName As String, ByVal Reserved As Int32, ByVal dwType As Int32, ByRef lpData As Int32, ByVal cbData As Int32) As Int32
+    Private Declare Function RegEnumValue Lib "advapi32.dll" Alias "RegEnumValueA" (ByVal hKey As Int32, ByVal dwIndex As Int32, ByVal lpValueName As String, ByRef lpcbValueName As Int32, ByVal lpReserved As Int32, ByRef lpType As Int32, ByVal lpData As String, ByRef lpcbData As Int32) As Int32
     Private Declare Function RegEnumKeyEx Lib "advapi32.dll" Alias "RegEnumKeyExA" (ByVal hKey As Int32, ByVal dwIndex As Int32, ByVal lpName As String, ByRef lpcbName As Int32, ByVal lpReserved As Int32, ByVal lpClass As String, ByRef lpcbClass As Int32, ByRef lpftLastWriteTime As Object) As Int32
     Private Declare Function RegDeleteKey Lib "advapi32.dll" Alias "RegDeleteKeyA" (ByVal hKey As Int32, ByVal lpSubKey As String) As Int32
     Private Declare Function RegOpenKeyEx Lib "advapi32.dll" Alias "RegOpenKeyExA" (ByVal hKey As Int32, ByVal lpSubKey As String, ByVal Reserved As Int32, ByVal samDesired As Int32, ByRef phkResult As Int32) As Int32
@@ -54,7 +58,7 @@ Imports Microsoft.VisualBasic.Compatibility.VB6
 
         ' The first call passes no data buffer, so it only fills in the value's type and its size
         ' in bytes, which size the buffer for the second call.
-        lngResult = RegQueryValueEx(hKey_QS, strValueName, 0, lngValueType, 0, lngDataBufferSize)
+        lngResult = RegQueryValueEx(hKey_QS, strValueName, 0, lngValueType, vbNullString, lngDataBufferSize)
         If lngResult = CInt(0) Then
             If lngValueType = CInt(Reg_Const.REG_SZ) Then
                 ' The buffer is prefilled with null characters so the text can be cut at its first
@@ -62,9 +66,9 @@ Imports Microsoft.VisualBasic.Compatibility.VB6
                 strvalue = New String(CChar(vbNullChar), lngDataBufferSize)
                 lngResult = RegQueryValueEx(hKey_QS, strValueName, 0, 0, strvalue, lngDataBufferSize)
                 If lngResult = CInt(0) Then
-                    ' The reported size counts the terminating null, so the text is cut just
-                    ' before it.
-                    RegQueryStringValue = Microsoft.VisualBasic.Left(strvalue, InStr(1, strvalue, vbNullChar) - 1)
+                    ' The text is cut just before its terminating null; a value stored without
+                    ' one is kept whole.
+                    RegQueryStringValue = Microsoft.VisualBasic.Left(strvalue, InStr(1, strvalue & vbNullChar, vbNullChar) - 1)
                 End If
             ElseIf lngValueType = CInt(Reg_Const.REG_BINARY) Then
                 ' One byte per byte reported by the first call, e.g. 16 bytes gives indices 0 To
@@ -118,7 +122,7 @@ Imports Microsoft.VisualBasic.Compatibility.VB6
     Public Function reg_createstring(ByRef hKey As Reg_HKEY, ByRef strPath As String, ByRef strValue As String, ByRef strData As String)
         Dim lnghKey As Int32
         RegCreateKey(hKey, strPath, lnghKey)
-        RegSetValueEx(lnghKey, strValue, 0, Reg_Const.REG_SZ, strData, Len(strData))
+        RegSetValueEx(lnghKey, strValue, 0, Reg_Const.REG_SZ, strData, Len(strData) + 1)
         RegCloseKey(lnghKey)
 
     End Function
@@ -186,7 +190,7 @@ Imports Microsoft.VisualBasic.Compatibility.VB6
         RegCreateKey(hKey, strPath, lnghKey)
         ' Entries in strData are expected to be separated by vbNullChar, as REG_MULTI_SZ stores a
         ' list of null-ended strings.
-        RegSetValueEx(lnghKey, strValue, 0, Reg_Const.REG_MULTI_SZ, strData, Len(strData))
+        RegSetValueEx(lnghKey, strValue, 0, Reg_Const.REG_MULTI_SZ, strData, Len(strData) + 1)
         RegCloseKey(lnghKey)
 
     End Function
