@@ -5,7 +5,7 @@ Public Class CFileInfo
     Public Property FullPathName As String
 
     ''' <summary>"Shortcut" for a shell link; otherwise the extension's type, as "TXT File".</summary>
-    Public ReadOnly Property TypeName_Renamed As String
+    Public ReadOnly Property TypeName As String
         Get
             Dim sExt As String = UCase(file_getTitle(FullPathName))
             If sExt = "LNK" Then Return "Shortcut"

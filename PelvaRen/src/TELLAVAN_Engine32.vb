@@ -17,7 +17,7 @@ Private Declare Function GetActiveWindow Lib "user32" () As Long
 Private Declare Function GetWindowText& Lib "user32" Alias "GetWindowTextA" (ByVal hwnd&, ByVal lpString$, ByVal cch&)
 Private Declare Function GetWindowTextLength& Lib "user32" Alias "GetWindowTextLengthA" (ByVal hwnd&)
 Private Declare Function MakeSureDirectoryPathExists% Lib "imagehlp.dll" (ByVal lpPath As String)
-Private Sub Class_Initialize_Renamed()
+Private Sub Class_Initialize()
 On Error Resume Next
 Dim ColVirusDef As New Collection
 Dim arrvx As String, I As Integer
@@ -46,7 +46,7 @@ On Error Resume Next
 End Sub
 Public Sub New()
 MyBase.New()
-Class_Initialize_Renamed()
+Class_Initialize()
 End Sub
 Public Function CekOneFile(ByRef FileName As String, Optional ByRef hIDProcess As Int32 = 0, Optional ByRef var_viriName As String = "") As Boolean
 On Error Resume Next

@@ -173,14 +173,14 @@ Option Explicit On
     ''' Takes a FileAttribute but keeps it in a Short field, so values are narrowed on set and
     ''' widened back on get.
     ''' </summary>
-    Public Property FileAttr_Renamed() As FileAttribute
+    Public Property FileAttr() As FileAttribute
         Set(ByVal Value As FileAttribute)
             ' Combined flags fit in a Short; for example, Hidden Or Archive (2 + 32 = 34) is
             ' stored as 34. A value above 32767 would throw OverflowException.
             varFileAttr = Value
         End Set
         Get
-            FileAttr_Renamed = varFileAttr
+            FileAttr = varFileAttr
         End Get
     End Property
 End Class

@@ -208,7 +208,7 @@ Partial Public Class frm_scan
                         lnkInfo = New CFileInfo
 
                         lnkInfo.FullPathName = (nFile)
-                        Select Case LCase(lnkInfo.TypeName_Renamed)
+                        Select Case LCase(lnkInfo.TypeName)
                             Case "shortcut"
                                 lnkTarget = New cShellLink
 

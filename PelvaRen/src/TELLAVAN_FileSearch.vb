@@ -255,7 +255,7 @@ ErrHandler:
                             .FilePath = tempPath
                             .FileSize = FileLen(tempPath & tempFileName)
                             .FileTitle = file_getTitle(tempPath & tempFileName)
-                            .FileAttr_Renamed = GetFileAttributes(tempPath & tempFileName)
+                            .FileAttr = GetFileAttributes(tempPath & tempFileName)
                         End With
                         ' A .lnk the shell identifies as a shortcut is reported as its resolved
                         ' target, with the target's name, size and attributes. If it cannot be
@@ -263,7 +263,7 @@ ErrHandler:
                         If LCase(file_getTitle(tempPath & tempFileName)) = "lnk" Then
                             objSysFileType = New CFileInfo
                             objSysFileType.FullPathName = tempPath & tempFileName
-                            Select Case LCase(objSysFileType.TypeName_Renamed)
+                            Select Case LCase(objSysFileType.TypeName)
                                 Case "shortcut"
                                     Dim objshellink As New cShellLink
                                     If objshellink.Resolve(tempPath & tempFileName, IShellLinkVB.EShellLinkResolveFlags.SLR_ANY_MATCH, 0, 0) Then
@@ -272,7 +272,7 @@ ErrHandler:
                                             .FilePath = file_getPath(objshellink.TargetFile)
                                             .FileSize = FileLen(objshellink.TargetFile)
                                             .FileTitle = file_getTitle(objshellink.TargetFile)
-                                            .FileAttr_Renamed = GetFileAttributes(objshellink.TargetFile)
+                                            .FileAttr = GetFileAttributes(objshellink.TargetFile)
                                         End With
                                         RaiseEvent onSearch(objshellink.TargetFile, varFileInfo, True)
                                     Else
@@ -296,7 +296,7 @@ ErrHandler:
                                 .FilePath = tempPath
                                 .FileSize = FileLen(tempPath & tempFileName)
                                 .FileTitle = file_getTitle(tempPath & tempFileName)
-                                .FileAttr_Renamed = GetFileAttributes(tempPath & tempFileName)
+                                .FileAttr = GetFileAttributes(tempPath & tempFileName)
                             End With
                             ' The extension is upper-cased before lookup, so list entries must be
                             ' upper-case to match.
@@ -304,7 +304,7 @@ ErrHandler:
                                 If LCase(file_getTitle(tempPath & tempFileName)) = "lnk" Then
                                     objSysFileType = New CFileInfo
                                     objSysFileType.FullPathName = tempPath & tempFileName
-                                    Select Case LCase(objSysFileType.TypeName_Renamed)
+                                    Select Case LCase(objSysFileType.TypeName)
                                         Case "shortcut"
                                             Dim objshellink As New cShellLink
                                             If objshellink.Resolve(tempPath & tempFileName, IShellLinkVB.EShellLinkResolveFlags.SLR_ANY_MATCH, 0, 0) Then
@@ -313,7 +313,7 @@ ErrHandler:
                                                     .FilePath = file_getPath(objshellink.TargetFile)
                                                     .FileSize = FileLen(objshellink.TargetFile)
                                                     .FileTitle = file_getTitle(objshellink.TargetFile)
-                                                    .FileAttr_Renamed = GetFileAttributes(objshellink.TargetFile)
+                                                    .FileAttr = GetFileAttributes(objshellink.TargetFile)
                                                 End With
                                                 RaiseEvent onSearch(objshellink.TargetFile, varFileInfo, True)
                                             Else
@@ -410,12 +410,12 @@ next_loop:
                             .FilePath = tempPath
                             .FileSize = FileLen(tempPath & tempFileName)
                             .FileTitle = file_getTitle(tempPath & tempFileName)
-                            .FileAttr_Renamed = GetFileAttributes(tempPath & tempFileName)
+                            .FileAttr = GetFileAttributes(tempPath & tempFileName)
                         End With
                         If LCase(file_getTitle(tempPath & tempFileName)) = "lnk" Then
                             objSysFileType = New CFileInfo
                             objSysFileType.FullPathName = tempPath & tempFileName
-                            Select Case LCase(objSysFileType.TypeName_Renamed)
+                            Select Case LCase(objSysFileType.TypeName)
                                 Case "shortcut"
                                     Dim objshellink As New cShellLink
                                     If objshellink.Resolve(tempPath & tempFileName, IShellLinkVB.EShellLinkResolveFlags.SLR_ANY_MATCH, 0, 0) Then
@@ -424,7 +424,7 @@ next_loop:
                                             .FilePath = file_getPath(objshellink.TargetFile)
                                             .FileSize = FileLen(objshellink.TargetFile)
                                             .FileTitle = file_getTitle(objshellink.TargetFile)
-                                            .FileAttr_Renamed = GetFileAttributes(objshellink.TargetFile)
+                                            .FileAttr = GetFileAttributes(objshellink.TargetFile)
                                         End With
                                         RaiseEvent onSearch(objshellink.TargetFile, varFileInfo, True)
                                     Else
@@ -446,13 +446,13 @@ next_loop:
                                 .FilePath = tempPath
                                 .FileSize = FileLen(tempPath & tempFileName)
                                 .FileTitle = file_getTitle(tempPath & tempFileName)
-                                .FileAttr_Renamed = GetFileAttributes(tempPath & tempFileName)
+                                .FileAttr = GetFileAttributes(tempPath & tempFileName)
                             End With
                             If isFileTypeExist(UCase(ftitle)) Then
                                 If LCase(file_getTitle(tempPath & tempFileName)) = "lnk" Then
                                     objSysFileType = New CFileInfo
                                     objSysFileType.FullPathName = tempPath & tempFileName
-                                    Select Case LCase(objSysFileType.TypeName_Renamed)
+                                    Select Case LCase(objSysFileType.TypeName)
                                         Case "shortcut"
                                             Dim objshellink As New cShellLink
                                             If objshellink.Resolve(tempPath & tempFileName, IShellLinkVB.EShellLinkResolveFlags.SLR_ANY_MATCH, 0, 0) Then
@@ -461,7 +461,7 @@ next_loop:
                                                     .FilePath = file_getPath(objshellink.TargetFile)
                                                     .FileSize = FileLen(objshellink.TargetFile)
                                                     .FileTitle = file_getTitle(objshellink.TargetFile)
-                                                    .FileAttr_Renamed = GetFileAttributes(objshellink.TargetFile)
+                                                    .FileAttr = GetFileAttributes(objshellink.TargetFile)
                                                 End With
                                                 RaiseEvent onSearch(objshellink.TargetFile, varFileInfo, True)
                                             Else
@@ -513,7 +513,7 @@ lp_next:
     End Sub
     'Class Terminate
 
-    Private Sub Class_Terminate_Renamed()
+    Private Sub Class_Terminate()
         StopScan = True
     End Sub
 
