@@ -18,7 +18,7 @@ namespace ValneNo
         private Label lblname;
         private PictureBox back1;
         private PictureBox help1;
-        private usbm manage;
+        private UsbManager manage;
         private IContainer components = null;
 
         protected override void Dispose(bool disposing)
@@ -193,11 +193,11 @@ namespace ValneNo
         public USB_drive()
         {
             InitializeComponent();
-          manage = new usbm();
+          manage = new UsbManager();
             // Items are filled from the drives present at construction; later changes arrive only
             // through StateChanged.
-            myset theDrives = manage.GetAvailableDisks();
-            foreach (mydrive item in theDrives)
+            UsbDiskCollection theDrives = manage.GetAvailableDisks();
+            foreach (UsbDisk item in theDrives)
             {
              ComboBox1.Items.Add(item.ToString());
             }
@@ -210,9 +210,9 @@ namespace ValneNo
         private void DoStateChanged(UsbStateChangedEventArgs e)
         {
            if (e.State == UsbStateChange.Added)
-               ComboBox1.Items.Add(e.dirv1.ToString());
+               ComboBox1.Items.Add(e.Disk.ToString());
            else
-               ComboBox1.Items.Remove(e.dirv1.ToString());
+               ComboBox1.Items.Remove(e.Disk.ToString());
         }
 
         private void Button2_Click(object sender, EventArgs e)

@@ -9,11 +9,11 @@ namespace iTuner
     /// <summary>
     /// A removable drive; its text is the drive's path.
     /// </summary>
-    public class mydrive
+    public class UsbDisk
     {
         private readonly string name;
 
-        public mydrive(string name)
+        public UsbDisk(string name)
         {
             this.name = name;
         }
@@ -27,45 +27,45 @@ namespace iTuner
     /// <summary>
     /// The removable drives present.
     /// </summary>
-    public class myset : List<mydrive>
+    public class UsbDiskCollection : List<UsbDisk>
     {
     }
 
     public class UsbStateChangedEventArgs : EventArgs
     {
-        public UsbStateChangedEventArgs(UsbStateChange state, mydrive drive)
+        public UsbStateChangedEventArgs(UsbStateChange state, UsbDisk disk)
         {
             State = state;
-            dirv1 = drive;
+            Disk = disk;
         }
 
         public UsbStateChange State { get; private set; }
-        public mydrive dirv1 { get; private set; }
+        public UsbDisk Disk { get; private set; }
     }
 
     /// <summary>
     /// Lists the removable drives through WMI and reports each one plugged or unplugged, on the
     /// thread that created it (the window's).
     /// </summary>
-    public class usbm
+    public class UsbManager
     {
         private readonly SynchronizationContext context = SynchronizationContext.Current ?? new WindowsFormsSynchronizationContext();
         private readonly ManagementEventWatcher watcher = new ManagementEventWatcher("SELECT * FROM Win32_VolumeChangeEvent");
 
         public event UsbStateChangedEventHandler StateChanged;
 
-        public usbm()
+        public UsbManager()
         {
             watcher.EventArrived += new EventArrivedEventHandler(watcher_EventArrived);
             watcher.Start();
         }
 
-        public myset GetAvailableDisks()
+        public UsbDiskCollection GetAvailableDisks()
         {
-            myset disks = new myset();
+            UsbDiskCollection disks = new UsbDiskCollection();
             foreach (ManagementObject disk in new ManagementObjectSearcher("SELECT * FROM Win32_LogicalDisk WHERE DriveType = 2").Get())
             {
-                disks.Add(new mydrive(disk["Name"].ToString()));
+                disks.Add(new UsbDisk(disk["Name"].ToString()));
             }
             return disks;
         }
@@ -74,7 +74,7 @@ namespace iTuner
         private void watcher_EventArrived(object sender, EventArrivedEventArgs e)
         {
             UsbStateChange state = Convert.ToInt32(e.NewEvent["EventType"]) == 2 ? UsbStateChange.Added : UsbStateChange.Removed;
-            UsbStateChangedEventArgs args = new UsbStateChangedEventArgs(state, new mydrive(e.NewEvent["DriveName"].ToString()));
+            UsbStateChangedEventArgs args = new UsbStateChangedEventArgs(state, new UsbDisk(e.NewEvent["DriveName"].ToString()));
             context.Post(delegate { if (StateChanged != null) StateChanged(args); }, null);
         }
     }
