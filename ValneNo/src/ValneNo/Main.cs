@@ -105,8 +105,8 @@ namespace ValneNo
 
         private void Main_Load(object sender, EventArgs e)
         {
-            Class2.form_name(this);
-            Class2.all1(this, panel1);
+            FormStyle.style_frame_controls(this);
+            FormStyle.style_form_and_panel(this, panel1);
         }
 
         private void button1_Click(object sender, EventArgs e)
@@ -128,7 +128,7 @@ namespace ValneNo
 
         private void close_Click(object sender, EventArgs e)
         {
-            Class2.exit1();
+            FormStyle.confirm_exit();
         }
 
         private void minimisebtn_Click(object sender, EventArgs e)

@@ -70,9 +70,9 @@ namespace ValneNo
 
         private void Tools_Load(object sender, EventArgs e)
         {
-            Class2.form_name(this);
-            Class2.all1(this, panel1);
-            Class2.seticon(this);
+            FormStyle.style_frame_controls(this);
+            FormStyle.style_form_and_panel(this, panel1);
+            FormStyle.seticon(this);
         }
 
         private void button1_Click(object sender, EventArgs e)

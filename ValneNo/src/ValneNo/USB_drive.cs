@@ -231,14 +231,14 @@ namespace ValneNo
 
         private void USB_drive_Load(object sender, EventArgs e)
         {
-            Class2.form_name(this);
-            Class2.bt(panel1);
+            FormStyle.style_frame_controls(this);
+            FormStyle.style_panel(panel1);
             // Equal minimum and maximum sizes fix the window at 592 by 428.
             this.MaximumSize = new System.Drawing.Size(592, 428);
             this.MinimumSize = new System.Drawing.Size(592, 428);
             this.BackgroundImage = new Bitmap(Application.StartupPath + "/image/2u.png");
             this.BackgroundImageLayout = ImageLayout.Stretch;
-            Class2.seticon(this);
+            FormStyle.seticon(this);
         }
 
         private void back1_Click(object sender, EventArgs e)

@@ -186,9 +186,9 @@ namespace ValneNo
 
         private void full_system_scan_Load(object sender, EventArgs e)
         {
-            Class2.form_name(this);
-            Class2.all1(this, panel1);
-            Class2.seticon(this);
+            FormStyle.style_frame_controls(this);
+            FormStyle.style_form_and_panel(this, panel1);
+            FormStyle.seticon(this);
         }
 
         private void button4_Click(object sender, EventArgs e)

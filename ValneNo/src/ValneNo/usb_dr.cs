@@ -142,14 +142,14 @@ namespace ValneNo
         }
         private void usb_dr_Load(object sender, EventArgs e)
         {
-            Class2.form_name(this);
-            Class2.bt(panel9);
+            FormStyle.style_frame_controls(this);
+            FormStyle.style_panel(panel9);
             // Equal minimum and maximum sizes fix the window size.
             this.MaximumSize = new Size(592, 428);
             this.MinimumSize = new Size(592, 428);
             this.BackgroundImage = new Bitmap(Application.StartupPath + @"/image/2u.png");
             this.BackgroundImageLayout = ImageLayout.Stretch;
-            Class2.seticon(this);
+            FormStyle.seticon(this);
             // Registry state is applied first and the saved database value then overrides it when
             // it matches a known option text.
             USB_getStatus();

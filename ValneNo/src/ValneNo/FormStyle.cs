@@ -10,9 +10,9 @@ namespace ValneNo
     /// helper walks only the direct children of the form or panel it is given, so nested controls
     /// are left as they are.
     /// </summary>
-    public static class Class2
+    public static class FormStyle
     {
-        static public void bt(Panel tab)
+        static public void style_panel(Panel tab)
         {
             tab.AutoScroll = true;
             tab.BackColor = System.Drawing.Color.Transparent;
@@ -36,8 +36,8 @@ namespace ValneNo
                     B.Font = new Font("Microsoft Sans Serif", 10, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
                     BB.ForeColor = System.Drawing.Color.White;
                 }
-                // LinkLabel derives from Label, so links get this regular font too. lbl1 must run
-                // after this method for links to end up bold.
+                // LinkLabel derives from Label, so links get this regular font too. style_links must
+                // run after this method for links to end up bold.
                 if (B is System.Windows.Forms.Label)
                 {
                     B.Font = new Font("Microsoft Sans Serif", 10, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
@@ -46,7 +46,7 @@ namespace ValneNo
             }
 
         }
-        static public void btn(Panel tab1)
+        static public void style_images(Panel tab1)
         {
             // Panels with any other name are returned untouched.
             if (tab1.Name == "panel1_image")
@@ -108,7 +108,7 @@ namespace ValneNo
                 }
             }
         }
-        static public void lbl1(Panel tab)
+        static public void style_links(Panel tab)
         {
             foreach (Control B in tab.Controls)
             {
@@ -123,7 +123,7 @@ namespace ValneNo
         /// Only top-level controls of the form are matched. A control nested in a panel keeps its
         /// designer settings even if its name matches.
         /// </summary>
-        static public void form_name(Form f)
+        static public void style_frame_controls(Form f)
         {
             foreach (Control B in f.Controls)
             {
@@ -208,17 +208,18 @@ namespace ValneNo
             }
         }
 
-        public static void exit1()
+        public static void confirm_exit()
         {
             // Only Yes exits. No, or closing the box, returns with nothing changed.
             DialogResult result = MessageBox.Show("Do You Really Want To Exit from Tha Application", "Application Exit", MessageBoxButtons.YesNo);
             if (result == DialogResult.Yes)
             {
-                // This returns to the caller, so any code after the call to exit1 still runs.
+                // This returns to the caller, so any code after the call to confirm_exit still
+                // runs.
                 Application.Exit();
             }
         }
-        static public void bt1(Form tab)
+        static public void style_form(Form tab)
         {
             if (tab.Name == "Main")
             {
@@ -253,27 +254,27 @@ namespace ValneNo
 
         static public void all(Form f, Panel tab, Panel tab1)
         {
-            bt(tab);
-            bt1(f);
-            // lbl1 has to follow bt so that links keep the bold font rather than bt's regular
-            // label font.
-            btn(tab1);
-            lbl1(tab);
+            style_panel(tab);
+            style_form(f);
+            // style_links has to follow style_panel so that links keep the bold font rather than
+            // style_panel's regular label font.
+            style_images(tab1);
+            style_links(tab);
         }
-        static public void all1(Form f, Panel tab)
+        static public void style_form_and_panel(Form f, Panel tab)
         {
-            bt(tab);
-            bt1(f);
+            style_panel(tab);
+            style_form(f);
         }
         /// <summary>
-        /// Buttons and labels are not restyled here because bt is not called.
+        /// Buttons and labels are not restyled here because style_panel is not called.
         /// </summary>
-        static public void sum(Form f, Panel t)
+        static public void style_form_and_images(Form f, Panel t)
         {
             
 
-            bt1(f);
-            btn(t);
+            style_form(f);
+            style_images(t);
         }
 
         
