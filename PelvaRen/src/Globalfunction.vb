@@ -26,7 +26,7 @@ Public Module Globalfunction
         Dim Tray As NotifyIcon
     End Structure
 
-    Private Const WM_LBUTTONDBLCLK As Integer = &H203
+    Public Const WM_LBUTTONDBLCLK As Integer = &H203
 
     ''' <summary>The folder with a separator at its end.</summary>
     Public Function nPath(ByVal sPath As String) As String

@@ -83,7 +83,7 @@ cnn(x).Open()
 wsSql = "select virus_name,virus_crc_check,virus_family from virusdb where virus_crc_check = ?"
 
             Dim nds As New DataSet
-            Dim ndt As New DataTable
+            Dim ndt As DataTable
             Dim nda As OleDbDataAdapter
             Dim ndr As Integer
             nds.Clear()
@@ -146,7 +146,7 @@ cnn(x).Open()
 wsSql = "select virus_name,virus_crc_check,virus_family from virusdb where virus_crc_check = ?"
 
             Dim nds As New DataSet
-            Dim ndt As New DataTable
+            Dim ndt As DataTable
             Dim nda As OleDbDataAdapter
             Dim ndr As Integer
             nds.Clear()
@@ -176,9 +176,7 @@ End Function
 Public Function HasilKali(ByRef destA As Decimal, ByRef desB As Decimal) As Decimal
 If Not var_ClassID Then Exit Function
 On Error GoTo KALIERRORJN
-Dim S As Decimal
-S = destA * desB
-HasilKali = S
+HasilKali = destA * desB
 Exit Function
 KALIERRORJN:
 End Function
@@ -192,8 +190,7 @@ End Function
 Public Function dele_virus(ByRef filename As String) As Boolean
 On Error Resume Next
 SetFileAttributes(filename, FILE_ATTRIBUTE.FILE_ATTRIBUTE_NORMAL)
-Dim hasil As Boolean = IIf(ShellWinFile(opFileWindows.FO_DELETE, FOF_FILES.FOF_ALLOWUNDO, filename) = 0, True, False)
-dele_virus = hasil
+dele_virus = (ShellWinFile(opFileWindows.FO_DELETE, FOF_FILES.FOF_ALLOWUNDO, filename) = 0)
 End Function
 Public Function QuarantineFile(ByRef virus As String, ByRef FileName As String) As Boolean
 On Error GoTo q_err
@@ -204,8 +201,6 @@ On Error GoTo q_err
       Dim part2 As Decimal
       Dim filesize As Decimal
       Dim header As String
-      Dim headersize As Decimal
-      Dim newpartsize As Decimal
       Dim NewFileName As String
       
       filesize = FileLen(FileName)
@@ -221,10 +216,7 @@ On Error GoTo q_err
       FileGet(1, FS2)
       FileClose(1)
       
-      header = New String(vbNullChar, Len(FileName) + Len(virus) + 2)
       header = virus & vbNullChar & FileName & vbNullChar & vbNullChar
-      headersize = Len(header)
-      newpartsize = filesize - headersize + Len(header)
       NewFileName = nPath(My.Application.Info.DirectoryPath) & "Quarantines\" & VB6.Format(Today, "YYMMDD") & VB6.Format(TimeOfDay, "HHMMSS") & Int((Rnd() * 255)) & ".vqf"
       FileOpen(1, NewFileName, OpenMode.Binary, OpenAccess.Write)
       FilePut(1, header)

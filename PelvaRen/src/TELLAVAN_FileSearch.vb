@@ -208,8 +208,6 @@ ErrHandler:
         If db_check.file_exclud(path) = True Then Exit Function
         Dim ftitle As String, tempFileName As String, tempPath As String
         Dim objSysFileType As CFileInfo
-        Dim WFD As WIN32_FIND_DATA
-        WFD = New WIN32_FIND_DATA
         Dim tFileList As List(Of String)
         Dim tDirList As List(Of String)
         tFileList = New List(Of String)
@@ -375,8 +373,6 @@ next_loop:
         If db_check.file_exclud(path) = True Then Exit Function
         Dim ftitle As String, tempFileName As String, tempPath As String
         Dim objSysFileType As CFileInfo
-        Dim WFD As WIN32_FIND_DATA
-        WFD = New WIN32_FIND_DATA
         Dim tFileList As List(Of String)
         tFileList = New List(Of String)
         Dim strFileInfo As String

@@ -47,40 +47,38 @@ Imports Microsoft.VisualBasic.Compatibility.VB6
     ''' REG_BINARY or REG_DWORD (a REG_MULTI_SZ value gives Nothing).
     ''' </summary>
     Private Function RegQueryStringValue(ByVal hKey As Reg_HKEY, ByVal strValueName As String) As Object
-        Dim hKey_QS As Reg_HKEY
         Dim strvalue As String
         Dim lngResult As Int32
         Dim lngValueType As Int32
         Dim lngBuffer As Int32
         Dim strValueBuffer() As Byte
         Dim lngDataBufferSize As Int32
-        hKey_QS = hKey
 
         ' The first call passes no data buffer, so it only fills in the value's type and its size
         ' in bytes, which size the buffer for the second call.
-        lngResult = RegQueryValueEx(hKey_QS, strValueName, 0, lngValueType, vbNullString, lngDataBufferSize)
-        If lngResult = CInt(0) Then
-            If lngValueType = CInt(Reg_Const.REG_SZ) Then
+        lngResult = RegQueryValueEx(hKey, strValueName, 0, lngValueType, vbNullString, lngDataBufferSize)
+        If lngResult = 0 Then
+            If lngValueType = Reg_Const.REG_SZ Then
                 ' The buffer is prefilled with null characters so the text can be cut at its first
                 ' null afterwards.
-                strvalue = New String(CChar(vbNullChar), lngDataBufferSize)
-                lngResult = RegQueryValueEx(hKey_QS, strValueName, 0, 0, strvalue, lngDataBufferSize)
-                If lngResult = CInt(0) Then
+                strvalue = New String(vbNullChar, lngDataBufferSize)
+                lngResult = RegQueryValueEx(hKey, strValueName, 0, 0, strvalue, lngDataBufferSize)
+                If lngResult = 0 Then
                     ' The text is cut just before its terminating null; a value stored without
                     ' one is kept whole.
                     RegQueryStringValue = Microsoft.VisualBasic.Left(strvalue, InStr(1, strvalue & vbNullChar, vbNullChar) - 1)
                 End If
-            ElseIf lngValueType = CInt(Reg_Const.REG_BINARY) Then
+            ElseIf lngValueType = Reg_Const.REG_BINARY Then
                 ' One byte per byte reported by the first call, e.g. 16 bytes gives indices 0 To
                 ' 15.
-                ReDim strValueBuffer(0 To (CInt(lngDataBufferSize) - 1))
-                lngResult = RegQueryValueEx(hKey_QS, strValueName, 0, 0, strValueBuffer(0), lngDataBufferSize)
-                If lngResult = CInt(0) Then
+                ReDim strValueBuffer(0 To lngDataBufferSize - 1)
+                lngResult = RegQueryValueEx(hKey, strValueName, 0, 0, strValueBuffer(0), lngDataBufferSize)
+                If lngResult = 0 Then
                     RegQueryStringValue = CopyArray((strValueBuffer))
                 End If
-            ElseIf lngValueType = CInt(Reg_Const.REG_DWORD) Then
-                lngResult = RegQueryValueEx(hKey_QS, strValueName, 0, 0, lngBuffer, lngDataBufferSize)
-                If lngResult = CInt(0) Then
+            ElseIf lngValueType = Reg_Const.REG_DWORD Then
+                lngResult = RegQueryValueEx(hKey, strValueName, 0, 0, lngBuffer, lngDataBufferSize)
+                If lngResult = 0 Then
                     ' A REG_DWORD comes back as a number, not as text.
                     RegQueryStringValue = lngBuffer
                 End If
@@ -228,7 +226,7 @@ Imports Microsoft.VisualBasic.Compatibility.VB6
             Do While RegEnumValue(lngKeyHandle, lngValueIndex, strValueName, strValueBufferSize, 0, 0, strValueData, dwordBufferSize) <> ERROR_NO_MORE_ITEMS
 
                 ' Values with no data are not added to result.
-                If dwordBufferSize > CInt(0) Then
+                If dwordBufferSize > 0 Then
 
                     ' ReDim makes a new array each pass, so arrays already added to result keep
                     ' their contents.

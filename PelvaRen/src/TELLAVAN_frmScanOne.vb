@@ -50,7 +50,7 @@ Friend Class TELLAVAN_frmScanOne
 		On Error Resume Next
 		Select Case Index
 			Case 1
-				CreateTrayIcon(CInt(trayHook.Handle.ToInt32), myTray, CType(trayHook, System.Windows.Forms.PictureBox).Image, "AVIGen Anti Virus - Instance Scan")
+				CreateTrayIcon(trayHook.Handle.ToInt32, myTray, trayHook.Image, "AVIGen Anti Virus - Instance Scan")
 				Me.WindowState = System.Windows.Forms.FormWindowState.Minimized
 				Me.Hide()
 		End Select
@@ -88,7 +88,7 @@ Friend Class TELLAVAN_frmScanOne
 	
 	Private Sub TELLAVAN_frmScanOne_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
 		On Error Resume Next
-		CreateTrayIcon(CInt(trayHook.Handle.ToInt32), myTray, CType(trayHook, System.Windows.Forms.PictureBox).Image, "AVIGen Anti Virus - Instance Scan")
+		CreateTrayIcon(trayHook.Handle.ToInt32, myTray, trayHook.Image, "AVIGen Anti Virus - Instance Scan")
 	End Sub
 	
 	Private Sub TELLAVAN_frmScanOne_FormClosed(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
@@ -98,7 +98,7 @@ Friend Class TELLAVAN_frmScanOne
 		SearchCls = Nothing
 		Engine32.ClassIDApartement = vbNullChar & vbNullChar & vbNullChar & Chr(1) & Chr(1) & Chr(255)
 		
-		DeleteTrayIcon(CInt(trayHook.Handle.ToInt32), myTray)
+		DeleteTrayIcon(trayHook.Handle.ToInt32, myTray)
 	End Sub
 	
 	''' <summary>
@@ -114,7 +114,7 @@ Friend Class TELLAVAN_frmScanOne
 		stateTipeFile = AllFiles
 		UpdateTypeFile()
 		
-		SetWindowPos(CInt(Me.Handle.ToInt32), -1, 0, 0, 0, 0, 3)
+		SetWindowPos(Me.Handle.ToInt32, -1, 0, 0, 0, 0, 3)
 		Me.Show()
 		lblfilename.Text = "Initializing engine solution..."
 		
@@ -253,16 +253,13 @@ Friend Class TELLAVAN_frmScanOne
 	End Sub
 	
 	Private Sub trayHook_MouseDown(ByVal sender As Object, ByVal eventArgs As System.Windows.Forms.MouseEventArgs) Handles trayHook.MouseDown
-           Dim Button As Short = eventArgs.Button \ &H100000
-           Dim Shift As Short = System.Windows.Forms.Control.ModifierKeys \ &H10000
            Dim x As Single = VB6.PixelsToTwipsX(eventArgs.X)
-           Dim y As Single = VB6.PixelsToTwipsY(eventArgs.Y)
 		
 		Dim lResult As Integer
 		On Error Resume Next
 		lResult = x / VB6.TwipsPerPixelX
 		
-           If lResult = 515 Then
+           If lResult = WM_LBUTTONDBLCLK Then
                Me.Show()
                Me.WindowState = System.Windows.Forms.FormWindowState.Normal
            End If

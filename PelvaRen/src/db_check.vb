@@ -24,7 +24,6 @@ Module db_check
 
             ds.Clear()
             adp.Fill(ds, "ex_extension")
-            dt = New DataTable
             dt = ds.Tables(0)
             i = dt.Rows.Count
             ' Nothing equals 0 here, so any matching row returns True.
@@ -52,7 +51,6 @@ Module db_check
 
             ds.Clear()
             adp.Fill(ds, "exclude_file_folder")
-            dt = New DataTable
             dt = ds.Tables(0)
             i = dt.Rows.Count
             If i <> Nothing Then

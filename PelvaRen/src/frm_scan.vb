@@ -407,12 +407,9 @@ Partial Public Class frm_scan
         End If
 
 
-        Dim sPath As String
-
-        sPath = My.Application.Info.DirectoryPath
         ' MkDir raises an error when Quarantines already exists. On Error Resume Next swallows it,
         ' so calling this method again does no harm.
-        MkDir(Globalfunction.nPath(sPath) & "Quarantines")
+        MkDir(Globalfunction.nPath(My.Application.Info.DirectoryPath) & "Quarantines")
 
     End Sub
     Private Function AddToColFileType(ByRef ID As String)
