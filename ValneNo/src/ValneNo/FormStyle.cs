@@ -230,8 +230,7 @@ namespace ValneNo
                 tab.MaximumSize = new System.Drawing.Size(838, 582);
                 tab.MinimumSize = new System.Drawing.Size(838, 582);
                 
-                Icon ICOTrend = new System.Drawing.Icon(Application.StartupPath + "/image/logo.ico");
-                tab.Icon = ICOTrend;
+                tab.Icon = new System.Drawing.Icon(Application.StartupPath + "/image/logo.ico");
 
             }
             else
@@ -248,8 +247,7 @@ namespace ValneNo
         static public void seticon(Form f)
         {
             // The icon is loaded from disk on each call. If logo.ico is missing, this throws.
-            Icon ICOTrend = new System.Drawing.Icon(Application.StartupPath  + "/image/logo.ico");
-            f.Icon = ICOTrend;
+            f.Icon = new System.Drawing.Icon(Application.StartupPath + "/image/logo.ico");
         }
 
         static public void all(Form f, Panel tab, Panel tab1)

@@ -44,8 +44,7 @@ namespace ValneNo
                 OleDbDataAdapter da = new OleDbDataAdapter("select * from usb_drive", con);
                 DataSet ds = new DataSet();
                 da.Fill(ds, "usb_drive");
-                DataTable dataTable = new DataTable();
-                dataTable = ds.Tables[0];
+                DataTable dataTable = ds.Tables[0];
                 // The table holds at most one setting row. An empty table gets an insert and any other
                 // table gets an update.
                 if (dataTable.Rows.Count == 0)
