@@ -12,8 +12,8 @@ public class UsbDriveTests : IDisposable
     public UsbDriveTests()
     {
         Environment.SetEnvironmentVariable("SECURITY_REMOVABLE_ROOT", root);
-        Main.staticVar = new Main();
-        full_system_scan.staticVar = new full_system_scan();
+        Main.DefaultInstance = new Main();
+        full_system_scan.DefaultInstance = new full_system_scan();
     }
 
     public void Dispose() => Environment.SetEnvironmentVariable("SECURITY_REMOVABLE_ROOT", null);
@@ -28,7 +28,7 @@ public class UsbDriveTests : IDisposable
     /// <summary>Opens the removable-drive window as the scan window's Start does.</summary>
     private USB_drive Open()
     {
-        var scan = full_system_scan.staticVar;
+        var scan = full_system_scan.DefaultInstance;
         scan.Show();
         Ui.Find<ComboBox>(scan, "comboBox1").SelectedIndex = 2;
         Ui.Click(scan, "button4");
@@ -66,9 +66,9 @@ public class UsbDriveTests : IDisposable
         Ui.Find<ComboBox>(usb, "ComboBox1").SelectedIndex = 0;
         Ui.Click(usb, "Button1");
         Assert.True(usb.IsDisposed);
-        Assert.True(full_system_scan.staticVar.Visible);
-        Assert.Equal("2", Ui.Text(full_system_scan.staticVar, "lblFiles"));
-        Assert.Equal("1", Ui.Text(full_system_scan.staticVar, "lblThreats"));
+        Assert.True(full_system_scan.DefaultInstance.Visible);
+        Assert.Equal("2", Ui.Text(full_system_scan.DefaultInstance, "lblFiles"));
+        Assert.Equal("1", Ui.Text(full_system_scan.DefaultInstance, "lblThreats"));
     }
 
     [Fact]
@@ -78,10 +78,10 @@ public class UsbDriveTests : IDisposable
         Ui.Click(usb, "Button1");
         Assert.Equal("Plug removable device", Ui.Text(usb, "ComboBox1"));
 
-        var scan = full_system_scan.staticVar;
+        var scan = full_system_scan.DefaultInstance;
         Ui.Click(usb, "Button2");
         Assert.True(usb.IsDisposed);
-        Assert.True(Main.staticVar.Visible);
+        Assert.True(Main.DefaultInstance.Visible);
         Application.DoEvents();
         Assert.False(scan.Visible);
         Assert.Equal(0, Ui.Find<ComboBox>(scan, "comboBox1").SelectedIndex);
@@ -92,10 +92,10 @@ public class UsbDriveTests : IDisposable
     public void Back_ReturnsToTheScanWindow()
     {
         var usb = Open();
-        Assert.False(full_system_scan.staticVar.Visible);
+        Assert.False(full_system_scan.DefaultInstance.Visible);
         Ui.ClickOn(usb, "back1");
         Assert.True(usb.IsDisposed);
-        Assert.True(Ui.Pump(() => full_system_scan.staticVar.Visible));
-        Assert.False(Main.staticVar.Visible);
+        Assert.True(Ui.Pump(() => full_system_scan.DefaultInstance.Visible));
+        Assert.False(Main.DefaultInstance.Visible);
     }
 }

@@ -8,28 +8,28 @@ public class WindowsTests
     [Fact]
     public void MainOpensScanAndTools_AndEachWindowLeadsBack()
     {
-        Main.staticVar = new Main();
-        Tools.staticVar = new Tools();
-        full_system_scan.staticVar = new full_system_scan();
-        Main.staticVar.Show();
+        Main.DefaultInstance = new Main();
+        Tools.DefaultInstance = new Tools();
+        full_system_scan.DefaultInstance = new full_system_scan();
+        Main.DefaultInstance.Show();
 
-        Ui.Click(Main.staticVar, "button1");
-        Assert.True(full_system_scan.staticVar.Visible);
-        Assert.False(Main.staticVar.Visible);
-        Ui.ClickOn(full_system_scan.staticVar, "back1");
-        Assert.True(Main.staticVar.Visible);
+        Ui.Click(Main.DefaultInstance, "button1");
+        Assert.True(full_system_scan.DefaultInstance.Visible);
+        Assert.False(Main.DefaultInstance.Visible);
+        Ui.ClickOn(full_system_scan.DefaultInstance, "back1");
+        Assert.True(Main.DefaultInstance.Visible);
 
-        Ui.Click(Main.staticVar, "button2");
-        Assert.True(Tools.staticVar.Visible);
-        Ui.Click(Tools.staticVar, "button1");
+        Ui.Click(Main.DefaultInstance, "button2");
+        Assert.True(Tools.DefaultInstance.Visible);
+        Ui.Click(Tools.DefaultInstance, "button1");
         var usb = Application.OpenForms.OfType<usb_dr>().Last();
-        Assert.False(Tools.staticVar.Visible);
+        Assert.False(Tools.DefaultInstance.Visible);
         Ui.Click(usb, "button1");
-        Assert.True(Tools.staticVar.Visible);
-        Ui.ClickOn(Tools.staticVar, "back1");
-        Assert.True(Main.staticVar.Visible);
-        Assert.False(Tools.staticVar.Visible);
-        Main.staticVar.Close();
+        Assert.True(Tools.DefaultInstance.Visible);
+        Ui.ClickOn(Tools.DefaultInstance, "back1");
+        Assert.True(Main.DefaultInstance.Visible);
+        Assert.False(Tools.DefaultInstance.Visible);
+        Main.DefaultInstance.Close();
     }
 
     [Fact]

@@ -111,13 +111,13 @@ namespace ValneNo
 
         private void button1_Click(object sender, EventArgs e)
         {
-            full_system_scan.staticVar.Show();
+            full_system_scan.DefaultInstance.Show();
             Hide();
         }
 
         private void button2_Click(object sender, EventArgs e)
         {
-            Tools.staticVar.Show();
+            Tools.DefaultInstance.Show();
             Hide();
         }
 
@@ -136,6 +136,6 @@ namespace ValneNo
             WindowState = FormWindowState.Minimized;
         }
 
-        public static Main staticVar = null;
+        public static Main DefaultInstance = null;
     }
 }

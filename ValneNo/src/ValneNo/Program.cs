@@ -11,10 +11,10 @@ namespace ValneNo
         [STAThread]
         static void Main()
         {
-            ValneNo.Main.staticVar = new Main();
-            Tools.staticVar = new Tools();
-            full_system_scan.staticVar = new full_system_scan();
-            Application.Run(ValneNo.Main.staticVar);
+            ValneNo.Main.DefaultInstance = new Main();
+            Tools.DefaultInstance = new Tools();
+            full_system_scan.DefaultInstance = new full_system_scan();
+            Application.Run(ValneNo.Main.DefaultInstance);
         }
     }
 }

@@ -84,9 +84,9 @@ namespace ValneNo
         private void back1_Click(object sender, EventArgs e)
         {
             Hide();
-            Main.staticVar.Show();
+            Main.DefaultInstance.Show();
         }
 
-        public static Tools staticVar = null;
+        public static Tools DefaultInstance = null;
     }
 }

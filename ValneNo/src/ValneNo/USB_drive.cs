@@ -221,12 +221,12 @@ namespace ValneNo
             // screen.
             Exfunction.OnSelectDlg = false;
             Close();
-            full_system_scan.staticVar.sw.Stop();
-            full_system_scan.staticVar.button4.Enabled = true;
-            full_system_scan.staticVar.button2.Enabled = false ;
-            full_system_scan.staticVar.button3.Enabled = false ;
-            full_system_scan.staticVar.comboBox1.SelectedIndex = 0 ;
-            Main.staticVar.Show();
+            full_system_scan.DefaultInstance.sw.Stop();
+            full_system_scan.DefaultInstance.button4.Enabled = true;
+            full_system_scan.DefaultInstance.button2.Enabled = false ;
+            full_system_scan.DefaultInstance.button3.Enabled = false ;
+            full_system_scan.DefaultInstance.comboBox1.SelectedIndex = 0 ;
+            Main.DefaultInstance.Show();
         }
 
         private void USB_drive_Load(object sender, EventArgs e)
@@ -266,10 +266,10 @@ namespace ValneNo
                 // screen is shown and DoCmdScan starts a full scan.
                 Close();
                 Exfunction.OnSelectDlg = true;
-                full_system_scan.staticVar.timer1.Enabled = true;
-                full_system_scan.staticVar.sw.Start();
-                full_system_scan.staticVar.Show();
-                full_system_scan.staticVar.DoCmdScan("Start", true);
+                full_system_scan.DefaultInstance.timer1.Enabled = true;
+                full_system_scan.DefaultInstance.sw.Start();
+                full_system_scan.DefaultInstance.Show();
+                full_system_scan.DefaultInstance.DoCmdScan("Start", true);
             }
         }
         #endregion
@@ -278,6 +278,6 @@ namespace ValneNo
         {
             System.Diagnostics.Process.Start(Application.StartupPath + "/pelvatec antivirus help/Pelvatec Antivirus Help.chm");
         }
-        public static USB_drive staticVar = null;
+        public static USB_drive DefaultInstance = null;
     }
 }

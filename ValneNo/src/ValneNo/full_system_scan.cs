@@ -204,7 +204,7 @@ namespace ValneNo
                 Hide();
                 USB_drive usb = new USB_drive();
                 // Back only closes USB_drive: this window comes back unless Cancel has shown Main.
-                usb.FormClosed += (s, a) => BeginInvoke(new Action(() => { if (!Main.staticVar.Visible) Show(); }));
+                usb.FormClosed += (s, a) => BeginInvoke(new Action(() => { if (!Main.DefaultInstance.Visible) Show(); }));
                 usb.Show();
                 return;
             }
@@ -238,7 +238,7 @@ namespace ValneNo
         private void back1_Click(object sender, EventArgs e)
         {
             Hide();
-            Main.staticVar.Show();
+            Main.DefaultInstance.Show();
         }
 
         private void timer1_Tick(object sender, EventArgs e)
@@ -326,6 +326,6 @@ namespace ValneNo
             listBox1.Items.Add(nFileName + " : " + arrv[1]);
         }
 
-        public static full_system_scan staticVar = null;
+        public static full_system_scan DefaultInstance = null;
     }
 }

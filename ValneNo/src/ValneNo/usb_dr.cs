@@ -338,14 +338,14 @@ namespace ValneNo
         private void back1_Click(object sender, EventArgs e)
         {
             this.Close();
-            // Tools.staticVar is shown again after this window closes, returning the user to it.
-            Tools.staticVar.Show();
+            // Tools.DefaultInstance is shown again after this window closes, returning the user to it.
+            Tools.DefaultInstance.Show();
         }
 
         private void button1_Click(object sender, EventArgs e)
         {
             this.Close();
-            Tools.staticVar.Show();
+            Tools.DefaultInstance.Show();
         }
 
         protected override void Dispose(bool disposing)
