@@ -366,8 +366,8 @@ next_loop:
     End Function
 
 
-    'file add many times
-    Private Function FindFilesAPI_double(ByRef path As String, ByRef cAllFiles As Boolean)
+    'the files of path itself, without its subfolders
+    Private Function FindFilesAPI_TopLevel(ByRef path As String, ByRef cAllFiles As Boolean)
         On Error Resume Next
         If path = "C:\WINDOWS" Or path = "C:\Program Files" Or path = "C:\RAGIT" Then Exit Function
         If db_check.file_exclud(path) = True Then Exit Function
@@ -500,11 +500,11 @@ lp_next:
     ''' <summary>
     ''' Scans only the top level of SearchPath. The flags behave the same way as in DoCmdSearchFile.
     ''' </summary>
-    Public Sub DoCmdSearchFile_double(ByRef SearchPath As String, Optional ByRef AllFiles As Boolean = True)
+    Public Sub DoCmdSearchFile_TopLevel(ByRef SearchPath As String, Optional ByRef AllFiles As Boolean = True)
         On Error Resume Next
         StopScan = False
         PauseScan = False
-        FindFilesAPI_double(SearchPath, AllFiles)
+        FindFilesAPI_TopLevel(SearchPath, AllFiles)
         StopScan = True
     End Sub
     'Class Terminate

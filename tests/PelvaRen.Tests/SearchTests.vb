@@ -56,7 +56,7 @@ Public Class SearchTests
         SaveSetting("PelvaRen", "Global", "FileType", "Selected")
         SaveSetting("PelvaRen", "Global", "FileSelected", "EXE|COM")
         search.UpdateTypeFile()
-        search.DoCmdSearchFile_double(sDir, False)
+        search.DoCmdSearchFile_TopLevel(sDir, False)
         reported.Sort()
         Assert.Equal({"a.exe=True", "b.txt=False", "c.tmp=False"}, reported)
     End Sub
