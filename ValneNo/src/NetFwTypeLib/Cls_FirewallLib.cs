@@ -13,7 +13,7 @@ namespace NetFwTypeLib
         /// selects the property.
         /// </summary>
         [DispId(0x00000001)]
-        INetFwProfile CurrentProfile { [param: In, MarshalAs(UnmanagedType.Interface)] [return: MarshalAs(UnmanagedType.Interface)] get; }
+        INetFwProfile CurrentProfile { [return: MarshalAs(UnmanagedType.Interface)] get; }
     }
 
     // INetFwMgr Coclass interface - NetFwMgr implements INetFwMgr
@@ -25,7 +25,7 @@ namespace NetFwTypeLib
         /// Reads the local firewall policy; its CurrentProfile gives the active profile.
         /// </summary>
         [DispId(0x00000001)]
-        INetFwPolicy LocalPolicy { [param: In, MarshalAs(UnmanagedType.Interface)] [return: MarshalAs(UnmanagedType.Interface)] get; }
+        INetFwPolicy LocalPolicy { [return: MarshalAs(UnmanagedType.Interface)] get; }
     }
 
     // INetFwProfile: NetFwProfile implements INetFwProfile
